@@ -1,0 +1,57 @@
+Partial Class FrmBrowser
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents DateiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripContainer1 As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents wbrBrowser As System.Windows.Forms.WebBrowser
+    Friend WithEvents pnlKlavier As System.Windows.Forms.Panel
+    Friend WithEvents tlstrpKlavier As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbtnNotenAnzeigen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbtnStatus As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbtnMidiInAktiv As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tscboMidiInDevs As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbtnMidiOutAktiv As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tscboMidiOutDevs As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents tscboMidiOutInstruments As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuMidiOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMidiSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tscbtnInfo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tscbtnStart As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdUpdate As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdInstallDownload As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents picLogo As System.Windows.Forms.PictureBox
+    Friend WithEvents tslblPedalLinks As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tslblPedalMitte As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tslblPedalRechts As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tscboUrl As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents tsBtnStop As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnRecord As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tscbtnLeft As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tscbtnRight As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tscbtnHome As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tscbtnHtmlUpdate As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents pnlTastenVorlagen As System.Windows.Forms.Panel
+    Friend WithEvents picTasteWeiss4 As System.Windows.Forms.PictureBox
+    Friend WithEvents picTasteWeiss3 As System.Windows.Forms.PictureBox
+    Friend WithEvents picTasteWeiss2 As System.Windows.Forms.PictureBox
+    Friend WithEvents picTasteWeiss1 As System.Windows.Forms.PictureBox
+    Friend WithEvents picTasteSchwarz4 As System.Windows.Forms.PictureBox
+    Friend WithEvents picTasteSchwarz3 As System.Windows.Forms.PictureBox
+    Friend WithEvents picTasteSchwarz2 As System.Windows.Forms.PictureBox
+    Friend WithEvents picTasteSchwarz1 As System.Windows.Forms.PictureBox
+    Friend WithEvents mnuApp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSoftwareInfo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+End Class

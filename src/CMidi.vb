@@ -285,6 +285,26 @@ Public Class CMidi
         Klangeffekte8
     End Enum
 
+    Public Enum GO As Short
+        MODUS_STOP = 0
+        ''' <summary>Nach einem Musiktext (Musiklink) wird gespielt</summary>
+        MODUS_TUTOR = 1
+    End Enum
+
+    ''' <summary>Nachrichten an die Callback-Funktion von winmm</summary>
+    Public Enum MidiInMsg
+        MIM_OPEN = &H3C1
+        MIM_CLOSE = &H3C2
+        MIM_DATA = &H3C3
+        MIM_LONGDATA = &H3C4
+        MIM_ERROR = &H3C5
+        MIM_LONGERROR = &H3C6
+        MOM_OPEN = &H3C7
+        MOM_CLOSE = &H3C8
+        MOM_DONE = &H3C9
+        MIM_MOREDATA = &H3CC
+    End Enum
+
     Public Delegate Sub MidiInProc_Delegate(ByVal hmIN As Integer, ByVal wMsg As Integer, ByVal dwInstance As Integer, ByVal dwParam1 As Integer, ByVal dwParam2 As Integer)
     ''' <summary>
     ''' The delegate lives in a shared field so it is not collected while winmm still holds the

@@ -5,6 +5,8 @@ Imports System.Drawing
 Partial Public Class FrmBrowser
     Inherits System.Windows.Forms.Form
 
+    Private a As Boolean
+
     ''' <summary>
     ''' Runs its body only once. The flag is set before any loading, so a repeated call during or
     ''' after the loading returns at once.

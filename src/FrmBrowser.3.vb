@@ -131,6 +131,8 @@ Partial Public Class FrmBrowser
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'FirstInitAfterPaint wird bei cmdHome_Paint aufgerufen
+        ' Midi-In kommt auf dem Thread von winmm an und wird an den Thread des Fensters gereicht:
+        del_MidiIn = Sub(bytes, source) BeginInvoke(New MidiIn_Delegate(AddressOf MusicRecived), bytes, source)
         ListInDevs(tscboMidiInDevs)
         ListOutDevs(tscboMidiOutDevs)
     End Sub

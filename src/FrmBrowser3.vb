@@ -39,6 +39,10 @@ Partial Public Class FrmBrowser
         End Sub
     End Structure
 
+    Public Sub TastenAnimation(ByVal index As Short, ByVal Zustand As Short, ByVal Ri As Short, ByVal velo As Short)
+        Call New AniType(index, Zustand, Ri, velo).TastenAnimation()
+    End Sub
+
 #Region "Software-Anzeige"
     Private Sub RefreshAktSoftware(sAppFolder As String)
 
@@ -69,7 +73,7 @@ Partial Public Class FrmBrowser
     Private Sub mnuOnline_Click(sender As System.Object, e As System.EventArgs)
         SwitchLocalWeb()
     End Sub
-    Private Sub tscbtnHtmlUpdate_Click(sender As System.Object, e As System.EventArgs) Handles tscbtnHtmlUpdate.Click
+    Private Sub tscbtnHtmlUpdate_Click(sender As System.Object, e As System.EventArgs) Handles tscbtnHtmlUpdate.Click, DeckblattAktualisierenToolStripMenuItem.Click
         If UpdateHtml() Then BrowseHome()
     End Sub
     Private Sub tscbtnLeft_Click(sender As System.Object, e As System.EventArgs) Handles tscbtnLeft.Click

@@ -191,7 +191,8 @@ Partial Public Class FrmBrowser
             tscboMidiOutInstruments.SelectedIndex += 1
         End While
         If tscboMidiOutInstruments.Enabled Then
-            Dim x As Short = Val(tscboMidiOutInstruments.SelectedItem)
+            ' Die Liste zählt ab 001, die Programmnummern ab 0 (wie CMidi.InstrumenteEnum)
+            Dim x As Short = Val(tscboMidiOutInstruments.SelectedItem) - 1
             InstrumentSet(x, CShort(0))
         End If
         CheckMidiStatus()

@@ -60,9 +60,10 @@ Public Class Programm
                 texte.Add(CStr(box.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
                 Dim antwort As DialogResult = If(texte.Count <= antworten.Length, antworten(texte.Count - 1), DialogResult.OK)
                 FrmMain.Invoke(Sub()
-                                   Dim knopf = box.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = antwort)
-                                   If knopf Is Nothing Then knopf = box.Controls.OfType(Of Button).First(Function(b) b.DialogResult = DialogResult.Yes)
-                                   knopf.PerformClick()
+                                   ' Monos Meldungen tragen die Antwort nur im Text ihrer Knöpfe
+                                   Dim knoepfe = box.Controls.OfType(Of Button).ToDictionary(Function(b) b.Text.Replace("&", ""))
+                                   If Not knoepfe.ContainsKey(antwort.ToString) AndAlso antwort = DialogResult.OK Then antwort = DialogResult.Yes
+                                   knoepfe(antwort.ToString).PerformClick()
                                End Sub)
             End If
             Thread.Sleep(50)

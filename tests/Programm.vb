@@ -84,6 +84,23 @@ Public Class Programm
         o.GetType.GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(o, args)
     End Sub
 
+    ''' <summary>
+    ''' Gibt im offenen Datei- oder Ordnerdialog von Mono den Pfad ein und bestätigt ihn.
+    ''' </summary>
+    Public Shared Sub DialogBestaetigen(ByVal sPfad As String)
+        WarteBis(Function() OffenesFenster("DialogForm") IsNot Nothing)
+        Dim f As Form = OffenesFenster("DialogForm")
+        FrmMain.BeginInvoke(Sub()
+                                Dim dlg As Object = f.GetType.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                If TypeOf dlg Is FolderBrowserDialog Then
+                                    CType(dlg, FolderBrowserDialog).SelectedPath = sPfad
+                                Else
+                                    f.Controls.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = sPfad
+                                End If
+                                f.Controls.OfType(Of Button).First(Function(b) {"OK", "Open", "Save"}.Contains(b.Text)).PerformClick()
+                            End Sub)
+    End Sub
+
     ''' <summary>Die Zeilen, die der winmm-Stand-in seit der Marke gesendet hat</summary>
     Public Shared Function MidiOut(ByVal iMarke As Integer) As List(Of String)
         Return MidiOutZeilen().Skip(iMarke).ToList

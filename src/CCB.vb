@@ -307,7 +307,8 @@ Public Class CCB
     End Function
 
     Private Shared Function IsInsideFolder(ByVal sFolder As String, ByVal sFilePath As String) As Boolean
-        Dim sBase As String = Path.GetFullPath(If(sFolder = "", ".", sFolder)).TrimEnd("\"c) & "\"
+        ' GetFullPath liefert unter Mono "/" als Trenner
+        Dim sBase As String = Path.GetFullPath(If(sFolder = "", ".", sFolder)).TrimEnd("\"c, Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         Dim sFull As String = Path.GetFullPath(sFilePath)
         Return sFull.StartsWith(sBase, StringComparison.OrdinalIgnoreCase)
     End Function

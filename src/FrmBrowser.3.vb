@@ -588,7 +588,7 @@ Partial Public Class FrmBrowser
         'Über STRG- + 0-9/numpad0-9 den Favouriten hervorholen:
         If e.Control Then
             Dim i As Short = -1, Key As Short
-            Key = e.KeyValue
+            Key = e.KeyCode ' KeyValue enthält unter Mono auch die Umschalttasten
             ' Ctrl with top-row keys (codes 48-57) or numpad keys (96-105). 0 goes home; n opens
             ' the nth favourite, so Ctrl+3 selects item index 2, and only when at least 3 items
             ' exist. Other keys leave i at -1.

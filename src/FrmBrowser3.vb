@@ -179,6 +179,8 @@ Partial Public Class FrmBrowser
             fs.Flush()
             fs.Close()
             fs = Nothing
+            ' Sonst bleibt die Verbindung belegt und spätere Downloads warten bis zum Timeout
+            response.Close()
         Catch ex As Exception
             DateiDownload = False
             MsgBox(ex.Message & vbNewLine & "URL:" & vbNewLine & sURL & vbNewLine & "Lokal:" & vbNewLine & sLocal, MsgBoxStyle.Critical, "Fehler beim Download einer Datei")

@@ -116,7 +116,7 @@ Public Class FrmSchnellstarter
         ' launches nothing.
         If grdStarter.CurrentCell.ColumnIndex > 0 And e.Control = False Then Exit Sub
         ' Keys.A (65) gives "A"; every row with that key is launched.
-        Dim Taste As String = Chr(e.KeyValue), i As Integer
+        Dim Taste As String = Chr(e.KeyCode), i As Integer ' KeyValue enthält unter Mono auch die Umschalttasten
         With grdStarter
             For i = 0 To grdStarter.Rows.Count - 1
                 If UCase(.Item(0, i).Value) = UCase(Taste) Then

@@ -60,17 +60,17 @@ Public Class MidiFile2
     Private Sub SetMidiText(ByVal sText As String)
         Dim sTeile() As String = Split(Mid(sText, 5), "_")
         Dim sKopf() As String = Split(sTeile(0), ".")
-        tMidi.PPQN = CShort(Val("&H" & sKopf(0)))
-        tMidi.MSproQN = CInt(Val("&H" & sKopf(1)))
-        tMidi.TicksPerSecond = CInt(Val("&H" & sKopf(2)))
+        tMidi.PPQN = Convert.ToInt16(sKopf(0), 16)
+        tMidi.MSproQN = Convert.ToInt32(sKopf(1), 16)
+        tMidi.TicksPerSecond = Convert.ToInt32(sKopf(2), 16)
 
         For i As Integer = 1 To UBound(sTeile)
             Dim sElement() As String = Split(sTeile(i), ".")
             Dim Daten(Len(sElement(1)) \ 2 - 1) As Byte
             For iByte As Integer = 0 To UBound(Daten)
-                Daten(iByte) = CByte(Val("&H" & Mid(sElement(1), iByte * 2 + 1, 2)))
+                Daten(iByte) = Convert.ToByte(Mid(sElement(1), iByte * 2 + 1, 2), 16)
             Next
-            tMidi.Track(0).Add(New MidiElementeType(CInt(Val("&H" & sElement(0))), Daten))
+            tMidi.Track(0).Add(New MidiElementeType(Convert.ToInt32(sElement(0), 16), Daten))
         Next
     End Sub
 

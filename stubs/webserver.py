@@ -52,7 +52,7 @@ class Server(BaseHTTPRequestHandler):
 
     def download(self, name):
         with open(os.path.join(self.server.html, "_CBR", "Software.txt"), encoding="utf-8-sig") as f:
-            zeilen = f.read().split("\r\n")[1:]
+            zeilen = f.read().splitlines()[1:]
         with open(self.server.anwendung, "rb") as f:
             programm = f.read()
         for zeile in zeilen:

@@ -54,7 +54,7 @@ Public Class Programm
         Dim texte As New List(Of String)
         Dim sw As Stopwatch = Stopwatch.StartNew
         Do Until ar.IsCompleted
-            If sw.ElapsedMilliseconds > 60000 Then Throw New TimeoutException("Aktion nicht beendet")
+            If sw.ElapsedMilliseconds > 60000 Then Throw New TimeoutException("Aktion nicht beendet: " & String.Join(" | ", texte.Distinct) & " / " & Lies(Function() String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Name & ":" & f.Visible))))
             Dim box As Form = OffenesFenster("MessageBoxForm")
             If box IsNot Nothing Then
                 texte.Add(CStr(box.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
@@ -62,7 +62,8 @@ Public Class Programm
                 FrmMain.Invoke(Sub()
                                    ' Monos Meldungen tragen die Antwort nur im Text ihrer Knöpfe
                                    Dim knoepfe = box.Controls.OfType(Of Button).ToDictionary(Function(b) b.Text.Replace("&", ""))
-                                   If Not knoepfe.ContainsKey(antwort.ToString) AndAlso antwort = DialogResult.OK Then antwort = DialogResult.Yes
+                                   If Not knoepfe.ContainsKey(antwort.ToString) Then antwort = If(knoepfe.ContainsKey("OK"), DialogResult.OK, DialogResult.Yes)
+                                   If Not knoepfe.ContainsKey(antwort.ToString) Then Throw New Exception(texte.Last & " [" & String.Join(",", knoepfe.Keys) & "]")
                                    knoepfe(antwort.ToString).PerformClick()
                                End Sub)
             End If

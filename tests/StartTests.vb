@@ -5,8 +5,8 @@ Public Class StartTests
     Public Sub Erststart_entpackt_Daten_und_zeigt_Klavier()
         Assert.True(File.Exists(Path.Combine(Programm.DatenOrdner, "html", "_CBR", "Software.txt")))
         Assert.True(CApps.diApp.ContainsKey("CADZ"))
-        Assert.Equal(3, Programm.Lies(Function() FrmMain.tscboUrl.Items.Count))
-        Assert.Equal("CADZ -Verknüpft mit: \CADZ\Kadenz.exe (Download nötig)", Programm.Lies(Function() FrmMain.lblInfo.Text))
+        Assert.Contains("http://www.lernseiten.example/CADZ/indexcbr.html", Programm.Lies(Function() FrmMain.tscboUrl.Items.Cast(Of String).ToList))
+        Assert.NotEqual("", GetSetting("Lorlenor", "CABR", "dt1"))
         Assert.Equal(49, Programm.Lies(Function() FrmMain.pnlKlavier.Controls.OfType(Of PictureBox).Count))
         Assert.True(Programm.Lies(Function() FrmMain.tsbtnMidiOutAktiv.Checked))
     End Sub

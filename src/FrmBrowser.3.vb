@@ -502,7 +502,7 @@ Partial Public Class FrmBrowser
         Dim i As Short
         With tscboUrl
             For i = 0 To .Items.Count - 1
-                sb.AppendLine(CStr(.Items(i)))
+                sb.Append(CStr(.Items(i)) & vbNewLine)
             Next
         End With
         ' The whole file is rewritten from the combobox items, so the saved list is exactly what

@@ -16,6 +16,12 @@ Public Class MidiFile2
     Private l_Original As List(Of MidiElementeType)
     Private i_PlayPos As Integer
 
+    ''' <summary>
+    ''' Verschiebung, mit der eine Note (Kanal * 128 + Originalnote) eingeschaltet wurde; ihr
+    ''' Note Off bekommt dieselbe, auch wenn Transpose inzwischen geändert wurde.
+    ''' </summary>
+    Private d_NoteVerschiebung As New Dictionary(Of Integer, Short)
+
 #End Region
 
 #Region "Konstruktoren"
@@ -199,7 +205,14 @@ Public Class MidiFile2
                 If Original.Data(0) >= &H90 AndAlso Not IsChannelOn(Original.Kanal) Then
                     Daten(0) = &HFF
                 Else
-                    Daten(1) = CByte(Math.Min(127, Math.Max(0, Original.Data(1) + i_Transpose)))
+                    Dim iNote As Integer = Original.Kanal * 128 + Original.Data(1), iVerschiebung As Short = i_Transpose
+                    If Original.Data(0) >= &H90 AndAlso Original.Data(2) > 0 Then
+                        d_NoteVerschiebung(iNote) = i_Transpose
+                    ElseIf d_NoteVerschiebung.ContainsKey(iNote) Then
+                        iVerschiebung = d_NoteVerschiebung(iNote)
+                        d_NoteVerschiebung.Remove(iNote)
+                    End If
+                    Daten(1) = CByte(Math.Min(127, Math.Max(0, Original.Data(1) + iVerschiebung)))
                 End If
         End Select
     End Sub

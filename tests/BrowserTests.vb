@@ -47,6 +47,12 @@ Public Class BrowserTests
         Programm.Tue(Sub() FrmMain.tscboUrl.Text = sUrl)
         Assert.Contains("hinzugefügt", Assert.Single(Programm.Tue(Sub() FrmMain.mnuSeiteSpeichern.PerformClick())))
         Assert.Contains(sUrl, File.ReadAllLines(sDatei))
+        ' Wie beim Start: die Liste aus der Datei, jede URL ein Eintrag
+        Assert.Contains(sUrl, Programm.Lies(Function()
+                                                FrmMain.tscboUrl.Items.Clear()
+                                                Programm.Rufe(FrmMain, "FillFavoritenListe")
+                                                Return FrmMain.tscboUrl.Items.Cast(Of String).ToArray
+                                            End Function))
         Assert.Contains("bereits", Assert.Single(Programm.Tue(Sub() FrmMain.mnuSeiteSpeichern.PerformClick())))
 
         ' Strg+4 wählt den vierten Favoriten

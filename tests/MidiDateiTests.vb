@@ -52,9 +52,16 @@ Public Class MidiDateiTests
                      End Sub)
         Dim iMarke As Integer = Programm.MidiOutZeilen.Count
         Dim sw As Stopwatch = Stopwatch.StartNew
-        Programm.Tue(Sub() FrmMain.mnuMusikAbspielen.PerformClick())
+        Dim ar = FrmMain.BeginInvoke(Sub() FrmMain.mnuMusikAbspielen.PerformClick())
+        ' Tonart verstellen, während die Note klingt: ihr Note Off trifft dieselbe Taste
+        Programm.WarteBis(Function() Programm.MidiOut(iMarke).Contains("91 45 64"))
+        Programm.Tue(Sub()
+                         frm.trbTonart.Value = 5
+                         Programm.Rufe(frm.trbTonart, "OnScroll", EventArgs.Empty)
+                     End Sub)
+        Programm.Warte(ar)
         Assert.True(sw.ElapsedMilliseconds > 3500)
-        Assert.Equal({"91 45 64", "80 3E 00", "81 45 00"}, Programm.MidiOut(iMarke).Where(Function(z) z.Substring(0, 1) Like "[89]"))
+        Assert.Equal({"91 45 64", "80 41 00", "81 45 00"}, Programm.MidiOut(iMarke).Where(Function(z) z.Substring(0, 1) Like "[89]"))
 
         ' Maus verlässt die Zeile: wieder alle Kanäle; Umschalten ohne Freischaltung wird abgelehnt
         Dim texte = Programm.Tue(Sub()

@@ -7,7 +7,8 @@ Public Class SchnellstarterTests
         Dim ar = FrmMain.BeginInvoke(Sub() FrmMain.mnuSchnellstarter.PerformClick())
         Programm.WarteBis(Function() Programm.OffenesFenster("FrmSchnellstarter") IsNot Nothing)
         Dim frm = CType(Programm.OffenesFenster("FrmSchnellstarter"), FrmSchnellstarter)
-        Assert.Equal({"C", "K", "U", "L"}, Programm.Lies(Function() frm.grdStarter.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToArray))
+        Dim Tasten = Function() Programm.Lies(Function() frm.grdStarter.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToArray)
+        Assert.Equal({"C", "K", "U", "L"}, Tasten())
 
         Dim iMarke As Integer = Programm.MidiOutZeilen.Count
         Programm.Tue(Sub()
@@ -26,5 +27,13 @@ Public Class SchnellstarterTests
         Dim zeilen = File.ReadAllLines(sDatei)
         Assert.Equal(5, zeilen.Length)
         Assert.Equal("M" & vbTab & "Startseite" & vbTab & "cs@cmd/HtmlDownload/CADZ", zeilen.Last)
+
+        ' Beim nächsten Öffnen liest LoadGrid die gespeicherten Zeilen wieder
+        ar = FrmMain.BeginInvoke(Sub() FrmMain.mnuSchnellstarter.PerformClick())
+        Programm.WarteBis(Function() Programm.OffenesFenster("FrmSchnellstarter") IsNot Nothing)
+        frm = CType(Programm.OffenesFenster("FrmSchnellstarter"), FrmSchnellstarter)
+        Assert.Equal({"C", "K", "U", "L", "M"}, Tasten())
+        Programm.Tue(Sub() frm.Close())
+        Programm.Warte(ar)
     End Sub
 End Class

@@ -8,11 +8,12 @@ Imports System.Threading
 
 Public Class CCB
     Public Shared Function GetUrlByteArray(ByVal sUrl As String) As Byte()
+        Dim response As System.Net.WebResponse = Nothing
         Try
             Dim request As System.Net.WebRequest = WebRequest.Create(sUrl)
-            Dim response As System.Net.WebResponse = request.GetResponse
+            response = request.GetResponse
             Dim dataStream As Stream = response.GetResponseStream()
-            Dim d(response.ContentLength) As Byte
+            Dim d(response.ContentLength - 1) As Byte
             Dim nGelesen As Integer = dataStream.Read(d, 0, response.ContentLength)
             Do While nGelesen > 0 AndAlso nGelesen < response.ContentLength
                 Dim nAnzahl As Integer = dataStream.Read(d, nGelesen, CInt(response.ContentLength) - nGelesen)
@@ -25,6 +26,9 @@ Public Class CCB
 
         Catch ex As Exception
             Return Nothing
+        Finally
+            ' Sonst bleibt die Verbindung belegt und spätere Anfragen warten
+            If response IsNot Nothing Then response.Close()
         End Try
 
     End Function
@@ -196,24 +200,25 @@ Public Class CCB
 
     Public Shared Function GetTextPage(ByVal sURL As String) As String
         Dim sText As String = ""
+        Dim resp As System.Net.WebResponse = Nothing
+        Dim sr As StreamReader = Nothing
 
         Try
 
             Dim req As System.Net.WebRequest
-            Dim resp As System.Net.WebResponse = Nothing
-            Dim sr As StreamReader = Nothing
 
             req = System.Net.WebRequest.Create(sURL)
             req.Method = "GET"
             req.Timeout = 120000
             resp = req.GetResponse()
-            sr = New StreamReader(resp.GetResponseStream(), System.Text.Encoding.UTF7)
+            sr = New StreamReader(resp.GetResponseStream(), System.Text.Encoding.UTF8)
             sText = sr.ReadToEnd()
-            sr.Close()
-            resp.Close()
 
         Catch EX As Exception
             MsgBox(EX.Message & vbCrLf & "URL:" & vbCrLf & sURL, vbCritical + vbOKOnly, "Fehler beim Laden eines Dokumentes")
+        Finally
+            If sr IsNot Nothing Then sr.Close()
+            If resp IsNot Nothing Then resp.Close()
         End Try
 
         Return sText

@@ -344,6 +344,11 @@ Public Class CMidi
     ''' Sixteen headers exist. SysexInStart and SysexInStop use only 0 to 3.
     ''' </summary>
     Public Shared tMidiHdr(15) As MIDIHDR
+    ''' <summary>
+    ''' Der Treiber behält die Adressen der Header, bis er die Puffer zurückgibt; deshalb bleibt das
+    ''' Array wie DatenBytes für die Laufzeit des Programms festgehalten.
+    ''' </summary>
+    Public Shared gchHdr As GCHandle = GCHandle.Alloc(tMidiHdr, GCHandleType.Pinned)
 
     Public Shared Sub MidiClose()
         midiInClose()
@@ -766,7 +771,8 @@ Public Class CMidi
             If value Then
                 ' The setter acts only on a change of state, so setting True twice does not queue
                 ' the buffers twice.
-                If Not tSysex.SysexInAktiv Then
+                ' Ohne geöffneten Eingang gibt es keine Puffer; der Schalter bleibt dann aus.
+                If Not tSysex.SysexInAktiv AndAlso MidiInAktiv Then
                     tSysex.SysexInAktiv = True
                     SysexInStart()
                 End If
@@ -802,6 +808,7 @@ Public Class CMidi
 
         If hResult <> 0 Then
             ShowMidiOutError(CShort(hResult), "PrepareHeader")
+            pinnedArray.Free()
             Exit Sub
         End If
 
@@ -809,12 +816,19 @@ Public Class CMidi
         hResult = midiOutLongMsg(MidiOutHandle, MidiHeader, Len(MidiHeader))
         If hResult <> 0 Then
             ShowMidiOutError(CShort(hResult), "MidiOutLongMsg")
+            pinnedArray.Free()
             Exit Sub
         End If
 
-        hResult = midiOutUnprepareHeader(MidiOutHandle, MidiHeader, Len(MidiHeader))
+        ' Solange der Treiber noch sendet, meldet Unprepare MIDIERR_STILLPLAYING (65): warten
+        Do
+            hResult = midiOutUnprepareHeader(MidiOutHandle, MidiHeader, Len(MidiHeader))
+            If hResult <> 65 Then Exit Do
+            Threading.Thread.Sleep(1)
+        Loop
         If hResult <> 0 Then
             ShowMidiOutError(CShort(hResult), "UnprepareHeader")
+            pinnedArray.Free()
             Exit Sub
         End If
         pinnedArray.Free()

@@ -20,9 +20,11 @@ Public Class CZip
                 hZip.Save(sZipPath)
             Catch ex2 As Exception
                 MsgBox(ex2.Message, MsgBoxStyle.Critical, "Die Datei konnte nicht gezippt werden.")
+                hZip.Dispose()
                 Return False
             End Try
         End Try
+        hZip.Dispose()
         Return True
     End Function
 
@@ -46,20 +48,22 @@ Public Class CZip
                 End If
             End If
 
-            Dim hZip As New Ionic.Zip.ZipFile(sZipPath)
-            If sKennwort <> "" Then hZip.Password = sKennwort
+            ' Using schließt die Zip-Datei wieder, auch wenn das Entpacken scheitert
+            Using hZip As New Ionic.Zip.ZipFile(sZipPath)
+                If sKennwort <> "" Then hZip.Password = sKennwort
 
-            ' Existing files are replaced without further asking. The prompt above is the only
-            ' confirmation.
-            hZip.ExtractAll(sFolderPath, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently)
+                ' Existing files are replaced without further asking. The prompt above is the only
+                ' confirmation.
+                hZip.ExtractAll(sFolderPath, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently)
+            End Using
             Return True
         Catch exPass As Ionic.Zip.BadPasswordException
             Dim strPasswort As String = InputBox("Bitte Kennwort eingeben", "Kennwort ungültig")
             If strPasswort <> "" Then
-                ' Retrying passes the new password but not Sicherheitsabfrage, so the overwrite
-                ' prompt appears again if the folder exists. Each wrong entry asks again, and an
+                ' Retrying passes the new password and Sicherheitsabfrage, so the overwrite prompt
+                ' appears again only if the caller asked for it. Each wrong entry asks again, and an
                 ' empty entry ends the loop.
-                Return UnzipFolder(sZipPath, sFolderPath, strPasswort)
+                Return UnzipFolder(sZipPath, sFolderPath, strPasswort, Sicherheitsabfrage)
             Else
                 'Ohne Passwort nichts anzeigen
                 Exit Function

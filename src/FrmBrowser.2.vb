@@ -46,6 +46,7 @@ Partial Public Class FrmBrowser
         Dim cLeft As String = Mid$(cNoten, (iTaste Mod 12) + 1, 1)
         ' y = 75 lies below the 65-pixel black keys, inside the 101-pixel white key.
         Grafik.DrawString(cLeft, Me.Font, Brushes.Chocolate, 8, 75)
+        Grafik.Dispose()
 
     End Sub
 

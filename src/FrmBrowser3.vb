@@ -26,8 +26,9 @@ Partial Public Class FrmBrowser
                 End If
 
 
-                If velo > 0 And velo < 128 Then velo = 128 - velo
-                Threading.Thread.Sleep(velo)
+                Dim iPause As Short = velo
+                If velo > 0 And velo < 128 Then iPause = 128 - velo
+                Threading.Thread.Sleep(iPause)
 
                 'Rekursiv
                 Zustand += Ri
@@ -111,11 +112,12 @@ Partial Public Class FrmBrowser
 
             sLocal = CCB.GetDataFolder() & "\" & CCB.GetFile(sUrl, "/")
 
-            If Not sLocal.Contains(".") Or Not sLocal.Contains(".") Then
+            If Not sUrl.Contains(".") Or Not sLocal.Contains(".") Then
                 Throw New Exception("Fehler bei der Pfadangabe")
             End If
 
-            If DateiDownload("http://download.notenschule.example/" & sUrl, sLocal, sModus) = False Then
+            ' Setup und Zip kommen über https, damit unterwegs niemand das ausgeführte Programm austauscht
+            If DateiDownload("https://download.notenschule.example/" & sUrl, sLocal, sModus) = False Then
                 Throw New Exception("Download fehlgeschlagen")
             End If
             If install Then
@@ -144,16 +146,17 @@ Partial Public Class FrmBrowser
     End Sub
     Private Function DateiDownload(sURL As String, sLocal As String, Optional sMsg As String = "Download") As Boolean
         DateiDownload = True
+        Dim response As System.Net.WebResponse = Nothing, fs As FileStream = Nothing
         Try
             sURL = CCB.UrlEncode(sURL)
             Dim request As System.Net.WebRequest = System.Net.WebRequest.Create(sURL)
-            Dim response As System.Net.WebResponse = request.GetResponse()
+            response = request.GetResponse()
 
             Dim resStream As Stream = response.GetResponseStream()
             Dim br As New BinaryReader(resStream)
 
             If File.Exists(sLocal) Then File.Delete(sLocal)
-            Dim fs As New FileStream(sLocal, FileMode.Create)
+            fs = New FileStream(sLocal, FileMode.Create)
             Dim byteBuffer As Integer
 
             byteBuffer = CInt(response.ContentLength)
@@ -179,11 +182,14 @@ Partial Public Class FrmBrowser
             fs.Flush()
             fs.Close()
             fs = Nothing
-            ' Sonst bleibt die Verbindung belegt und spätere Downloads warten bis zum Timeout
-            response.Close()
         Catch ex As Exception
             DateiDownload = False
             MsgBox(ex.Message & vbNewLine & "URL:" & vbNewLine & sURL & vbNewLine & "Lokal:" & vbNewLine & sLocal, MsgBoxStyle.Critical, "Fehler beim Download einer Datei")
+        Finally
+            ' Auch nach einem Fehler: sonst bleiben Datei und Verbindung belegt und spätere Downloads
+            ' warten bis zum Timeout
+            If fs IsNot Nothing Then fs.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
     Public Function UpdateHtml(sFolder As String, Optional sInfo As String = "Dokumentations-Update") As Boolean

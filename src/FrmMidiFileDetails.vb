@@ -83,8 +83,9 @@ Public Class FrmMidiFileDetails
         Dim sTeil As String
         Dim iCh As Short
 
-        iCol = dgvChannels.CurrentCell.ColumnIndex
-        iRow = dgvChannels.CurrentCell.RowIndex
+        ' Die angeklickte Zelle, nicht die aktuelle: ein Klick auf die Überschrift hat Zeile -1
+        iCol = e.ColumnIndex
+        iRow = e.RowIndex
 
         If iRow < 0 Or iCol < 0 Then Exit Sub
 

@@ -51,6 +51,8 @@ Public Class FrmSchnellstarter
 
 
     Private Sub cmnsStarter_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles cmnsStarter.ItemClicked
+        ' Ohne Zeilen gibt es keine aktuelle Zelle, in die etwas eingefügt werden könnte
+        If grdStarter.CurrentCell Is Nothing Then Exit Sub
         Dim Z As Integer = grdStarter.CurrentCell.RowIndex, MenuName As String, Laufwerk As String = ""
 
         MenuName = e.ClickedItem.Name
@@ -93,6 +95,7 @@ Public Class FrmSchnellstarter
     End Function
 
     Private Sub grdStarter_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdStarter.CellDoubleClick
+        If grdStarter.CurrentCell Is Nothing Then Exit Sub
         Dim Z As Integer = grdStarter.CurrentCell.RowIndex
 
         If Z < 0 Then Exit Sub
@@ -105,6 +108,7 @@ Public Class FrmSchnellstarter
 
         ' A click on a row or column header still sets a real cell, so the menu and double-click
         ' act on a row.
+        If grdStarter.Rows.Count = 0 Then Exit Sub 'Ohne Zeilen gibt es keine Zelle
         If C < 0 Then C = 2
         If R < 0 Then R = 0
 
@@ -112,10 +116,12 @@ Public Class FrmSchnellstarter
     End Sub
 
     Private Sub FrmSchnellstarter_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
-        ' In the key column any key launches; elsewhere Ctrl is needed, so typing in other cells
+        ' In the key column any letter or digit launches; elsewhere Ctrl is needed, so typing in other cells
         ' launches nothing.
-        If grdStarter.CurrentCell.ColumnIndex > 0 And e.Control = False Then Exit Sub
+        If grdStarter.CurrentCell Is Nothing OrElse grdStarter.CurrentCell.ColumnIndex > 0 And e.Control = False Then Exit Sub
         ' Keys.A (65) gives "A"; every row with that key is launched.
+        ' Tasten über Keys.Z (Ziffernblock, Funktionstasten) sind keine Buchstaben: NumPad3 (99) wäre "c"
+        If e.KeyCode > Keys.Z Then Exit Sub
         Dim Taste As String = Chr(e.KeyCode), i As Integer ' KeyValue enthält unter Mono auch die Umschalttasten
         With grdStarter
             For i = 0 To grdStarter.Rows.Count - 1

@@ -246,6 +246,8 @@ Public Class MidiFile
 
             Next
             EndOfTrackAdd(iTrackNach)
+            ' Die Elemente stehen nun im Ziel; sonst würden sie beim Speichern doppelt geschrieben
+            tMidi.Track(iTrackVon).Clear()
         Catch ex As Exception
             Dim ss As String = ex.Message
 
@@ -270,7 +272,7 @@ Public Class MidiFile
         TrackItem.DeltaTime -= DeltaTime
         tMidi.Track(TrackNr).Item(ItemNr) = TrackItem
         AddMidiData(TrackNr, DeltaTime, Bytes, ItemNr)
-
+        Return True
 
     End Function
     ''' <summary>
@@ -330,16 +332,16 @@ End_Function:
 
     End Function
     ''' <summary>
-    ''' &amp;HFF &amp;H2F is the End of Track meta event, stored without its length. Appended only
-    ''' if the last element is not exactly these two bytes. The track must not be empty; Item(Count
-    ''' - 1) throws then. Returns True when added.
+    ''' &amp;HFF &amp;H2F is the End of Track meta event, stored without its length. Appended if
+    ''' the track is empty or its last element is not exactly these two bytes. Returns True when
+    ''' added.
     ''' </summary>
     Private Function EndOfTrackAdd(ByVal TrackNr As Short) As Boolean
         Dim byteEnde() As Byte = {CByte(&HFF), CByte(&H2F)}
         Dim lLetzteDaTen As Integer
         lLetzteDaTen = tMidi.Track(TrackNr).Count - 1
         With tMidi.Track(TrackNr)
-            If Not BytesGleich(.Item(lLetzteDaTen).Data, byteEnde) Then
+            If lLetzteDaTen < 0 OrElse Not BytesGleich(.Item(lLetzteDaTen).Data, byteEnde) Then
 
                 .Add(New MidiElementeType(0, byteEnde, -1S))
 
@@ -349,7 +351,7 @@ End_Function:
         Return False
     End Function
     ''' <summary>
-    ''' Same precondition as EndOfTrackAdd: an empty track throws.
+    ''' The track must not be empty; Item(Count - 1) throws then.
     ''' </summary>
     Private Function EndOfTrackRemove(ByVal TrackNr As Short) As Boolean
         Dim byteEnde() As Byte = {CByte(&HFF), CByte(&H2F)}
@@ -371,27 +373,31 @@ End_Function:
         ' Data is stored without its length field; this puts it back for writing. ReDim Preserve
         ' allocates a new array, so the stored Data stays as it is. Example: &HFF &H51 &H07 &HA1
         ' &H20 becomes &HFF &H51 &H03 &H07 &HA1 &H20, and &HFF &H2F becomes &HFF &H2F &H00. The
-        ' length is written as a single byte.
+        ' length is written as a variable-length value, so 200 bytes give &H81 &H48.
         If Bytes(0) = &HFF Or Bytes(0) = CByte(&HF0) Then
             Dim UBTuBtLen As Short
 
             Dim i As Short
             Dim Index As Short
+            Dim VarLen() As Byte
 
             UBTuBtLen = CShort(UBound(Bytes) + 1)
 
-            ReDim Preserve uBtData(UBTuBtLen)
             Select Case Bytes(0)
                 Case &HFF
-                    uBtData(2) = CByte(UBound(Bytes) - 1)
-                    For i = 3 To UBTuBtLen
-                        uBtData(i) = Bytes(i - 1)
+                    VarLen = Int32ToVarlen(UBound(Bytes) - 1)
+                    ReDim Preserve uBtData(UBTuBtLen + UBound(VarLen))
+                    AddToByteArray(uBtData, VarLen, 2)
+                    For i = 2 To UBound(Bytes)
+                        uBtData(i + VarLen.Length) = Bytes(i)
                     Next
                 Case &HF0 'SysEx
-                    'Die Byte-Länge wird ohne Variable Lenght kodiert
-                    uBtData(1) = CByte(UBound(Bytes))
-                    For Index = 2 To UBTuBtLen
-                        uBtData(Index) = Bytes(Index - 1)
+                    'Die Byte-Länge wird als Variable Length kodiert
+                    VarLen = Int32ToVarlen(UBound(Bytes))
+                    ReDim Preserve uBtData(UBTuBtLen + UBound(VarLen))
+                    AddToByteArray(uBtData, VarLen, 1)
+                    For Index = 1 To UBound(Bytes)
+                        uBtData(Index + VarLen.Length) = Bytes(Index)
                     Next
 
             End Select
@@ -854,7 +860,7 @@ End_Function:
                 meteo = "Taktart"
             Case 89S
                 meteo = "Tonart"
-            Case 1407S
+            Case 127S
                 meteo = "Proproetary Event"
         End Select
         Return meteo
@@ -1163,15 +1169,15 @@ End_Function:
                             If UBound(Daten) >= 3 Then GetTonArt(CShort(Daten(2)), CShort(Daten(3)))
 
                         Case &H1S   'Texte
-                            AddText(tMidi.Text, GetText(Daten, 3S))
+                            AddText(tMidi.Text, GetText(Daten, 2S))
 
                         Case &H2S   'Copyright
 
-                            AddText(tMidi.CopyRight, GetText(Daten, 3S))
+                            AddText(tMidi.CopyRight, GetText(Daten, 2S))
 
                         Case &H3S To &H9S 'Restliche Texte
 
-                            AddText(tMidi.RestText, GetText(Daten, 3S))
+                            AddText(tMidi.RestText, GetText(Daten, 2S))
 
                     End Select
                 Case &H80S To &H8FS 'Note off
@@ -1242,7 +1248,7 @@ End_Function:
         If tMidi.Format = 1 Then
             Dim ii As Short
             ' Format 1 tracks play together, so each is merged into track 0 by absolute time.
-            ' Tracks 1 and up keep their own elements afterwards.
+            ' A merged track is left empty.
             For ii = 1S To CShort(UBound(tMidi.Track))
                 SpurenVerschmelzen(ii)
 
@@ -1260,21 +1266,20 @@ End_Function:
     ''' <summary>
     ''' The body starts at offset 8 so the chunk header can be written once its length is known.
     ''' Appends End of Track to the stored track if missing, so the track in memory keeps it after
-    ''' saving. The buffer holds 100001 bytes; iBytePos and i are Short, so a body past 32767 bytes
-    ''' or more than 32767 elements overflows.
+    ''' saving. The buffer holds 100001 bytes.
     ''' </summary>
     Private Function GetTrackBytes(ByVal TrackNr As Short) As Byte()
         Dim BytesTrack(100000) As Byte
-        Dim i As Short
+        Dim i As Integer
 
-        Dim iBytePos As Short = 8S
+        Dim iBytePos As Integer = 8
         Dim xEle As MidiElementeType
         Dim TrackLen() As Byte
         Dim iLen As Integer
 
         EndOfTrackAdd(TrackNr)
 
-        For i = 0 To CShort(tMidi.Track(TrackNr).Count - 1)
+        For i = 0 To tMidi.Track(TrackNr).Count - 1
             xEle = tMidi.Track(TrackNr).Item(i)
             iLen = AddToByteArray(BytesTrack, Int32ToVarlen(xEle.DeltaTime), _
                                   iBytePos)
@@ -1475,8 +1480,7 @@ End_Function:
         Set(ByVal Value As Boolean)
             ' MusicPlay runs synchronously, so setting True returns only once playback has
             ' finished or been stopped.
-            If Value And Not tMidi.IsPlaying Then MusicPlay()
-            tMidi.IsPlaying = Value
+            If Value And Not tMidi.IsPlaying Then MusicPlay() Else tMidi.IsPlaying = Value
 
 
         End Set
@@ -1600,9 +1604,15 @@ End_Function:
                     Case &H90 To &H9F
                         RaiseEvent Ton_Out(CShort(ele.Data(1)), CShort(ele.Data(2)), ele.Kanal)
 
+                    Case &HFF
+                        ' Ein Tempowechsel gilt für die folgenden Pausen
+                        If ele.Data(1) = &H51 AndAlso UBound(ele.Data) >= 4 Then GetTempo(BytesToInt32(0, ele.Data(2), ele.Data(3), ele.Data(4)))
+
                 End Select
 
             Next
+            ' Am Ende angekommen: die nächste Anfrage spielt wieder
+            tMidi.IsPlaying = False
 
         Catch ex As Exception
             Exit Sub

@@ -6,13 +6,16 @@ http_proxy erreicht (start.sh setzt sie).
 
 - http://www.lernseiten.example/_loc/htmlzip/<Ordner>.zip: der Ordner <html>/<Ordner>, frisch gezippt
 - http://www.lernseiten.example/<Pfad>: die Datei <html>/<Pfad>
-- http://download.notenschule.example/<Datei>: laut <html>/_CBR/Software.txt das Setup
+- https://download.notenschule.example/<Datei>: laut <html>/_CBR/Software.txt das Setup
   (InstallPath) oder das Update-Zip (UpdatePath) einer Anwendung; beide enthalten die
-  Stand-in-Anwendung (stubs/Anwendung), das Zip als <Name>.exe.
+  Stand-in-Anwendung (stubs/Anwendung), das Zip als <Name>.exe. Nur über https (CONNECT durch
+  den Proxy, TLS mit dem Zertifikat aus --zertifikat <Name>.pem/.key, dem Mono vertrauen muss).
 """
 import argparse
 import io
 import os
+import socketserver
+import ssl
 import sys
 import urllib.parse
 import zipfile
@@ -68,6 +71,17 @@ class Server(BaseHTTPRequestHandler):
                 return puffer.getvalue()
         return None
 
+    def do_CONNECT(self):
+        if self.path.split(":")[0] != DOWNLOAD:
+            self.send_error(404)
+            return
+        self.send_response(200, "Connection established")
+        self.end_headers()
+        self.connection = self.server.tls.wrap_socket(self.connection, server_side=True)
+        self.rfile = self.connection.makefile("rb", self.rbufsize)
+        self.wfile = socketserver._SocketWriter(self.connection)
+        self.close_connection = False
+
     def do_GET(self):
         url = urllib.parse.urlsplit(self.path)
         host = url.hostname or self.headers.get("Host", "").split(":")[0]
@@ -75,7 +89,7 @@ class Server(BaseHTTPRequestHandler):
         daten = None
         if host == WEB:
             daten = self.web(pfad)
-        elif host == DOWNLOAD:
+        elif host == DOWNLOAD and isinstance(self.connection, ssl.SSLSocket):
             daten = self.download(pfad.lstrip("/"))
         if daten is None:
             self.send_error(404)
@@ -91,8 +105,11 @@ def main():
     args.add_argument("--port", type=int, default=8765)
     args.add_argument("--html", default=os.path.join(HIER, "..", "src", "Reset", "html"))
     args.add_argument("--anwendung", default=os.path.join(HIER, "Anwendung", "bin", "Debug", "net48", "Anwendung.exe"))
+    args.add_argument("--zertifikat", required=True)
     a = args.parse_args()
     server = ThreadingHTTPServer(("127.0.0.1", a.port), Server)
+    server.tls = ssl.SSLContext(ssl.PROTOCOL_TLS_SERVER)
+    server.tls.load_cert_chain(a.zertifikat + ".pem", a.zertifikat + ".key")
     server.html = os.path.realpath(a.html)
     server.anwendung = a.anwendung
     print("Server-Stand-in auf http://127.0.0.1:%d" % a.port, file=sys.stderr)

@@ -75,6 +75,9 @@ Public Class BrowserTests
         Assert.Contains("überschrieben", Assert.Single(texte))
         Assert.True(File.Exists(sSeite))
         Assert.True(File.Exists(Path.Combine(Programm.DatenOrdner, "html", "_CBR.zip")))
+        ' Nach dem Entpacken hält das Programm die Zip-Datei nicht mehr offen
+        Dim ls As Process = Process.Start(New ProcessStartInfo("ls", "-l /proc/" & Process.GetCurrentProcess.Id & "/fd") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Assert.DoesNotContain("_CBR.zip", ls.StandardOutput.ReadToEnd)
     End Sub
 
     <Fact>

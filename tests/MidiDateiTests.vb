@@ -3,10 +3,14 @@ Imports System.Threading
 <Collection("Programm")>
 Public Class MidiDateiTests
 
-    ''' <summary>Format 1: Tempo-Spur, Spur 1 Kanal 0 (Programm 0), Spur 2 Kanal 1 (Programm 40)</summary>
+    ''' <summary>
+    ''' Format 1: Tempo-Spur mit Text und einem schnelleren Tempo am Ende, Spur 1 Kanal 0 (Programm 0),
+    ''' Spur 2 Kanal 1 (Programm 40)
+    ''' </summary>
     Private Shared Function MidiDatei() As String
         Dim spuren As Byte()() = {
-            New Byte() {&H0, &HFF, &H51, &H3, &H7, &HA1, &H20, &H0, &HFF, &H2F, &H0},
+            New Byte() {&H0, &HFF, &H51, &H3, &H7, &HA1, &H20, &H0, &HFF, &H1, &H5, &H48, &H61, &H6C, &H6C, &H6F,
+                        &H83, &H0, &HFF, &H51, &H3, &H1, &H0, &H0, &H0, &HFF, &H2F, &H0},
             New Byte() {&H0, &HC0, &H0, &H0, &H90, &H3C, &H64, &H83, &H0, &H80, &H3C, &H0, &H0, &HFF, &H2F, &H0},
             New Byte() {&H0, &HC1, &H28, &H0, &H91, &H43, &H64, &H83, &H0, &H81, &H43, &H0, &H0, &HFF, &H2F, &H0}}
         Dim daten As New List(Of Byte)(Text.Encoding.ASCII.GetBytes("MThd"))
@@ -41,6 +45,7 @@ Public Class MidiDateiTests
         Dim frm = CType(Programm.OffenesFenster("FrmMidiFileDetails"), FrmMidiFileDetails)
         Dim zeilen = Programm.Lies(Function() frm.dgvChannels.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(";", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).ToArray)
         Assert.Equal({"True;016;Konzertflügel;1", "True;033;Violine;1"}, zeilen)
+        Assert.Contains("Hallo", Programm.Lies(Function() frm.txtInfo.Text))
 
         ' Transponieren um 2 Halbtöne, Tempo halb so schnell, Kanal 33 solo (Maus über der Zeile)
         Programm.Tue(Sub()
@@ -70,6 +75,8 @@ Public Class MidiDateiTests
                                      Programm.Rufe(frm.dgvChannels, "OnCellClick", New DataGridViewCellEventArgs(0, 0))
                                  End Sub)
         Assert.Contains("Vollversion", Assert.Single(texte))
+        ' Ein Klick auf die Spaltenüberschrift (Zeile -1, wie Windows ihn meldet) schaltet keinen Kanal um
+        Assert.Empty(Programm.Tue(Sub() Programm.Rufe(frm, "dgvChannels_CellClick", frm.dgvChannels, New DataGridViewCellEventArgs(0, -1))))
         Assert.Equal("True", Programm.Lies(Function() frm.dgvChannels.Item(0, 0).Value))
         Assert.True(Programm.Lies(Function() cMF.IsChannelOn(16) AndAlso cMF.IsChannelOn(33)))
         Programm.Tue(Sub() frm.Close())

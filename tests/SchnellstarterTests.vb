@@ -16,6 +16,10 @@ Public Class SchnellstarterTests
                          Programm.Rufe(frm, "OnKeyUp", New KeyEventArgs(Keys.C))
                      End Sub)
         Assert.Equal({"90 3C 64", "90 3E 64", "90 40 64", "90 41 64", "90 43 64"}, Programm.MidiOut(iMarke).Where(Function(z) z.StartsWith("9")))
+        ' Ziffernblock und Funktionstasten sind keine Buchstaben: NumPad3 (99 = "c") startet nichts
+        iMarke = Programm.MidiOutZeilen.Count
+        Programm.Tue(Sub() Programm.Rufe(frm, "OnKeyUp", New KeyEventArgs(Keys.NumPad3)))
+        Assert.Empty(Programm.MidiOut(iMarke))
 
         ' Eine neue Zeile mit Taste wird beim Schließen gespeichert, eine ohne Taste nicht
         Programm.Tue(Sub()
@@ -33,7 +37,15 @@ Public Class SchnellstarterTests
         Programm.WarteBis(Function() Programm.OffenesFenster("FrmSchnellstarter") IsNot Nothing)
         frm = CType(Programm.OffenesFenster("FrmSchnellstarter"), FrmSchnellstarter)
         Assert.Equal({"C", "K", "U", "L", "M"}, Tasten())
-        Programm.Tue(Sub() frm.Close())
+
+        ' Ohne Zeilen: Taste, Klick auf die Spaltenüberschrift und Kontextmenü tun nichts
+        Programm.Tue(Sub()
+                         frm.grdStarter.Rows.Clear()
+                         Programm.Rufe(frm, "OnKeyUp", New KeyEventArgs(Keys.C))
+                         Programm.Rufe(frm, "grdStarter_CellMouseDown", frm.grdStarter, New DataGridViewCellMouseEventArgs(0, -1, 5, 5, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)))
+                         Programm.Rufe(frm.cmnsStarter, "OnItemClicked", New ToolStripItemClickedEventArgs(frm.cmnClipboard))
+                         frm.Close()
+                     End Sub)
         Programm.Warte(ar)
     End Sub
 End Class

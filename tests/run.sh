@@ -1,11 +1,16 @@
 #!/usr/bin/env bash
 # Baut den Velvevik-Tutor mit den Tests und führt sie unter Mono aus: in einem leeren HOME, mit
-# dem Server-Stand-in als http_proxy und den winmm-Dateien des Stand-ins, Fenster unter xvfb-run.
+# dem Server-Stand-in als http_proxy (https mit eigenem Zertifikat) und den winmm-Dateien des
+# Stand-ins, Fenster unter xvfb-run.
 set -e
 cd "$(dirname "$0")/.."
 dotnet build tests/LanreRix.Tests.vbproj -nologo -v q
 ORDNER=$(mktemp -d)
-python3 stubs/webserver.py --port 8766 &
+# Zertifikat des Server-Stand-ins für https://download.notenschule.example, dem Mono (HOME=$ORDNER) vertraut
+openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=download.notenschule.example" \
+    -addext "subjectAltName=DNS:download.notenschule.example" -keyout "$ORDNER/server.key" -out "$ORDNER/server.pem" 2>/dev/null
+HOME=$ORDNER cert-sync --quiet --user "$ORDNER/server.pem"
+python3 stubs/webserver.py --port 8766 --zertifikat "$ORDNER/server" &
 SERVER=$!
 trap 'kill $SERVER; rm -rf "$ORDNER"' EXIT
 PAKETE=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')

@@ -116,8 +116,8 @@ Public Class FrmSchnellstarter
     End Sub
 
     Private Sub FrmSchnellstarter_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
-        ' In the key column any letter or digit launches; elsewhere Ctrl is needed, so typing in other cells
-        ' launches nothing.
+        ' In the key column any letter or digit launches; elsewhere Ctrl is needed, so typing in
+        ' other cells launches nothing.
         If grdStarter.CurrentCell Is Nothing OrElse grdStarter.CurrentCell.ColumnIndex > 0 And e.Control = False Then Exit Sub
         ' Keys.A (65) gives "A"; every row with that key is launched.
         ' Tasten über Keys.Z (Ziffernblock, Funktionstasten) sind keine Buchstaben: NumPad3 (99) wäre "c"

@@ -17,8 +17,9 @@ PAKETE=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: /
 cd tests/bin/Debug/net48
 # Application.StartupPath (dort sucht der Erststart Reset.zip) ist der Ordner des Test-Runners:
 cp -n "$PAKETE/xunit.runner.console/2.9.3/tools/net48/"* .
+# -noappdomain: unter Mono hängt der Runner sonst manchmal beim Entladen der AppDomain
 HOME=$ORDNER MONO_IOMAP=all http_proxy=http://127.0.0.1:8766 WINMM_OUT_LOG=$ORDNER/midi_out.log WINMM_IN_FILE=$ORDNER/midi_in.txt \
-    xvfb-run -a -s "-screen 0 1280x900x24" mono xunit.console.exe LanreRix.Tests.dll -parallel none -noshadow $XUNIT_ARGS | tee "$ORDNER/ausgabe.txt"
+    xvfb-run -a -s "-screen 0 1280x900x24" mono xunit.console.exe LanreRix.Tests.dll -parallel none -noshadow -noappdomain $XUNIT_ARGS | tee "$ORDNER/ausgabe.txt"
 STATUS=${PIPESTATUS[0]}
 awk '/Total:/ { gsub(",", ""); print $3 - $5 - $7 - $9 " passed, " $5 + $7 " failed, " $9 " skipped" }' "$ORDNER/ausgabe.txt"
 exit "$STATUS"

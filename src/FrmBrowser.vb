@@ -4,8 +4,6 @@ Imports System.ComponentModel
 Imports System.Threading
 Imports System.Runtime.InteropServices.Marshal
 
-Imports CadMidLib
-
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FrmBrowser
     Inherits System.Windows.Forms.Form

@@ -144,7 +144,7 @@ Partial Class FrmBrowser
         '
         'mnuSoftwareInfo
         '
-        Me.mnuSoftwareInfo.Image = My.Resources.Resources.wri12
+        Me.mnuSoftwareInfo.Image = My.Resources.Resources.SoftwareInfo
         Me.mnuSoftwareInfo.Name = "mnuSoftwareInfo"
         Me.mnuSoftwareInfo.ShortcutKeys = System.Windows.Forms.Keys.F1
         Me.mnuSoftwareInfo.Size = New System.Drawing.Size(169, 22)
@@ -160,7 +160,7 @@ Partial Class FrmBrowser
         'mnuStartSoftware
         '
         Me.mnuStartSoftware.AccessibleRole = System.Windows.Forms.AccessibleRole.None
-        Me.mnuStartSoftware.Image = My.Resources.Resources.t___I256
+        Me.mnuStartSoftware.Image = My.Resources.Resources.SoftwareStarten
         Me.mnuStartSoftware.Name = "mnuStartSoftware"
         Me.mnuStartSoftware.ShortcutKeys = System.Windows.Forms.Keys.F5
         Me.mnuStartSoftware.Size = New System.Drawing.Size(169, 22)
@@ -174,7 +174,7 @@ Partial Class FrmBrowser
         '
         'mnuInstallDownload
         '
-        Me.mnuInstallDownload.Image = My.Resources.Resources.ICO3999
+        Me.mnuInstallDownload.Image = My.Resources.Resources.Installation
         Me.mnuInstallDownload.Name = "mnuInstallDownload"
         Me.mnuInstallDownload.Size = New System.Drawing.Size(169, 22)
         Me.mnuInstallDownload.Text = "Installation"
@@ -183,7 +183,7 @@ Partial Class FrmBrowser
         '
         'mnuUpdate
         '
-        Me.mnuUpdate.Image = My.Resources.Resources.ICO326
+        Me.mnuUpdate.Image = My.Resources.Resources.Download
         Me.mnuUpdate.Name = "mnuUpdate"
         Me.mnuUpdate.Size = New System.Drawing.Size(169, 22)
         Me.mnuUpdate.Text = "Download"
@@ -197,7 +197,7 @@ Partial Class FrmBrowser
         '
         'mnuOpenSoftwareFolder
         '
-        Me.mnuOpenSoftwareFolder.Image = My.Resources.Resources._2___I172
+        Me.mnuOpenSoftwareFolder.Image = My.Resources.Resources.SoftwareOrdner
         Me.mnuOpenSoftwareFolder.Name = "mnuOpenSoftwareFolder"
         Me.mnuOpenSoftwareFolder.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.F5), System.Windows.Forms.Keys)
         Me.mnuOpenSoftwareFolder.Size = New System.Drawing.Size(169, 22)
@@ -262,7 +262,7 @@ Partial Class FrmBrowser
         '
         'DeckblattAktualisierenToolStripMenuItem
         '
-        Me.DeckblattAktualisierenToolStripMenuItem.Image = My.Resources.Resources.ICO3897
+        Me.DeckblattAktualisierenToolStripMenuItem.Image = My.Resources.Resources.DeckblattAktualisieren
         Me.DeckblattAktualisierenToolStripMenuItem.Name = "DeckblattAktualisierenToolStripMenuItem"
         Me.DeckblattAktualisierenToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.F7), System.Windows.Forms.Keys)
         Me.DeckblattAktualisierenToolStripMenuItem.Size = New System.Drawing.Size(229, 22)
@@ -348,7 +348,7 @@ Partial Class FrmBrowser
         '
         'mnuMidiDetails
         '
-        Me.mnuMidiDetails.Image = My.Resources.Resources._175
+        Me.mnuMidiDetails.Image = My.Resources.Resources.MidiDetails
         Me.mnuMidiDetails.Name = "mnuMidiDetails"
         Me.mnuMidiDetails.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.M), System.Windows.Forms.Keys)
         Me.mnuMidiDetails.Size = New System.Drawing.Size(277, 22)
@@ -361,7 +361,7 @@ Partial Class FrmBrowser
         '
         'mnuMusikAufnehmen
         '
-        Me.mnuMusikAufnehmen.Image = My.Resources.Resources._1978
+        Me.mnuMusikAufnehmen.Image = My.Resources.Resources.Aufnahme
         Me.mnuMusikAufnehmen.Name = "mnuMusikAufnehmen"
         Me.mnuMusikAufnehmen.ShortcutKeys = System.Windows.Forms.Keys.F3
         Me.mnuMusikAufnehmen.Size = New System.Drawing.Size(277, 22)
@@ -378,7 +378,7 @@ Partial Class FrmBrowser
         '
         'mnuMusikAbspielen
         '
-        Me.mnuMusikAbspielen.Image = My.Resources.Resources._1977
+        Me.mnuMusikAbspielen.Image = My.Resources.Resources.Abspielen
         Me.mnuMusikAbspielen.Name = "mnuMusikAbspielen"
         Me.mnuMusikAbspielen.ShortcutKeys = System.Windows.Forms.Keys.F4
         Me.mnuMusikAbspielen.Size = New System.Drawing.Size(277, 22)
@@ -391,7 +391,7 @@ Partial Class FrmBrowser
         '
         'mnuSchnellstarter
         '
-        Me.mnuSchnellstarter.Image = My.Resources.Resources._502
+        Me.mnuSchnellstarter.Image = My.Resources.Resources.Schnellstarter
         Me.mnuSchnellstarter.Name = "mnuSchnellstarter"
         Me.mnuSchnellstarter.ShortcutKeys = System.Windows.Forms.Keys.F9
         Me.mnuSchnellstarter.Size = New System.Drawing.Size(277, 22)
@@ -692,7 +692,7 @@ Partial Class FrmBrowser
         'tsBtnStop
         '
         Me.tsBtnStop.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tsBtnStop.Image = My.Resources.Resources._1981
+        Me.tsBtnStop.Image = My.Resources.Resources.Stopp
         Me.tsBtnStop.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsBtnStop.Name = "tsBtnStop"
         Me.tsBtnStop.Size = New System.Drawing.Size(23, 22)
@@ -702,7 +702,7 @@ Partial Class FrmBrowser
         'tsptnPlay
         '
         Me.tsptnPlay.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tsptnPlay.Image = My.Resources.Resources._1977
+        Me.tsptnPlay.Image = My.Resources.Resources.Abspielen
         Me.tsptnPlay.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsptnPlay.Name = "tsptnPlay"
         Me.tsptnPlay.Size = New System.Drawing.Size(23, 22)
@@ -712,7 +712,7 @@ Partial Class FrmBrowser
         'tsBtnPause
         '
         Me.tsBtnPause.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tsBtnPause.Image = My.Resources.Resources._1979
+        Me.tsBtnPause.Image = My.Resources.Resources.Pause
         Me.tsBtnPause.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsBtnPause.Name = "tsBtnPause"
         Me.tsBtnPause.Size = New System.Drawing.Size(23, 22)
@@ -722,7 +722,7 @@ Partial Class FrmBrowser
         'tsBtnRecord
         '
         Me.tsBtnRecord.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tsBtnRecord.Image = My.Resources.Resources._1978
+        Me.tsBtnRecord.Image = My.Resources.Resources.Aufnahme
         Me.tsBtnRecord.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsBtnRecord.Name = "tsBtnRecord"
         Me.tsBtnRecord.Size = New System.Drawing.Size(23, 22)
@@ -763,7 +763,7 @@ Partial Class FrmBrowser
         'tscbtnInfo
         '
         Me.tscbtnInfo.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tscbtnInfo.Image = My.Resources.Resources.wri12
+        Me.tscbtnInfo.Image = My.Resources.Resources.SoftwareInfo
         Me.tscbtnInfo.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tscbtnInfo.Name = "tscbtnInfo"
         Me.tscbtnInfo.Size = New System.Drawing.Size(23, 22)
@@ -780,7 +780,7 @@ Partial Class FrmBrowser
         '
         Me.tscbtnStart.AccessibleName = "cmdNext"
         Me.tscbtnStart.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tscbtnStart.Image = My.Resources.Resources.t___I256
+        Me.tscbtnStart.Image = My.Resources.Resources.SoftwareStarten
         Me.tscbtnStart.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tscbtnStart.Name = "tscbtnStart"
         Me.tscbtnStart.Size = New System.Drawing.Size(23, 22)
@@ -795,7 +795,7 @@ Partial Class FrmBrowser
         'tscbtnFolderOpen
         '
         Me.tscbtnFolderOpen.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tscbtnFolderOpen.Image = My.Resources.Resources._2___I172
+        Me.tscbtnFolderOpen.Image = My.Resources.Resources.SoftwareOrdner
         Me.tscbtnFolderOpen.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tscbtnFolderOpen.Name = "tscbtnFolderOpen"
         Me.tscbtnFolderOpen.Size = New System.Drawing.Size(23, 22)
@@ -812,7 +812,7 @@ Partial Class FrmBrowser
         'cmdInstallDownload
         '
         Me.cmdInstallDownload.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.cmdInstallDownload.Image = My.Resources.Resources.ICO3999
+        Me.cmdInstallDownload.Image = My.Resources.Resources.Installation
         Me.cmdInstallDownload.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.cmdInstallDownload.Name = "cmdInstallDownload"
         Me.cmdInstallDownload.Size = New System.Drawing.Size(23, 22)
@@ -823,7 +823,7 @@ Partial Class FrmBrowser
         'cmdUpdate
         '
         Me.cmdUpdate.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.cmdUpdate.Image = My.Resources.Resources.ICO326
+        Me.cmdUpdate.Image = My.Resources.Resources.Download
         Me.cmdUpdate.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.cmdUpdate.Name = "cmdUpdate"
         Me.cmdUpdate.Size = New System.Drawing.Size(23, 22)
@@ -838,7 +838,7 @@ Partial Class FrmBrowser
         'tscbtnLeft
         '
         Me.tscbtnLeft.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tscbtnLeft.Image = My.Resources.Resources.E___I428
+        Me.tscbtnLeft.Image = My.Resources.Resources.Zurueck
         Me.tscbtnLeft.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tscbtnLeft.Name = "tscbtnLeft"
         Me.tscbtnLeft.Size = New System.Drawing.Size(23, 22)
@@ -847,7 +847,7 @@ Partial Class FrmBrowser
         'tscbtnRight
         '
         Me.tscbtnRight.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tscbtnRight.Image = My.Resources.Resources.E___I431
+        Me.tscbtnRight.Image = My.Resources.Resources.Vorwaerts
         Me.tscbtnRight.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tscbtnRight.Name = "tscbtnRight"
         Me.tscbtnRight.Size = New System.Drawing.Size(23, 22)
@@ -891,7 +891,7 @@ Partial Class FrmBrowser
         'tsbtnOnline
         '
         Me.tsbtnOnline.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.tsbtnOnline.Image = My.Resources.Resources._891
+        Me.tsbtnOnline.Image = My.Resources.Resources.Online
         Me.tsbtnOnline.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsbtnOnline.Name = "tsbtnOnline"
         Me.tsbtnOnline.Size = New System.Drawing.Size(23, 22)

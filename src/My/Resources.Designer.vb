@@ -20,39 +20,39 @@ Namespace My.Resources
             Return CType(ResourceManager.GetObject(sName), System.Drawing.Bitmap)
         End Function
 
-        Friend ReadOnly Property wri12() As System.Drawing.Bitmap
+        Friend ReadOnly Property SoftwareInfo() As System.Drawing.Bitmap
             Get
-                Return Bild("wri12")
+                Return Bild("SoftwareInfo")
             End Get
         End Property
 
-        Friend ReadOnly Property t___I256() As System.Drawing.Bitmap
+        Friend ReadOnly Property SoftwareStarten() As System.Drawing.Bitmap
             Get
-                Return Bild("t___I256")
+                Return Bild("SoftwareStarten")
             End Get
         End Property
 
-        Friend ReadOnly Property ICO3999() As System.Drawing.Bitmap
+        Friend ReadOnly Property Installation() As System.Drawing.Bitmap
             Get
-                Return Bild("ICO3999")
+                Return Bild("Installation")
             End Get
         End Property
 
-        Friend ReadOnly Property ICO326() As System.Drawing.Bitmap
+        Friend ReadOnly Property Download() As System.Drawing.Bitmap
             Get
-                Return Bild("ICO326")
+                Return Bild("Download")
             End Get
         End Property
 
-        Friend ReadOnly Property _2___I172() As System.Drawing.Bitmap
+        Friend ReadOnly Property SoftwareOrdner() As System.Drawing.Bitmap
             Get
-                Return Bild("_2___I172")
+                Return Bild("SoftwareOrdner")
             End Get
         End Property
 
-        Friend ReadOnly Property ICO3897() As System.Drawing.Bitmap
+        Friend ReadOnly Property DeckblattAktualisieren() As System.Drawing.Bitmap
             Get
-                Return Bild("ICO3897")
+                Return Bild("DeckblattAktualisieren")
             End Get
         End Property
 
@@ -62,57 +62,57 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property _175() As System.Drawing.Bitmap
+        Friend ReadOnly Property MidiDetails() As System.Drawing.Bitmap
             Get
-                Return Bild("_175")
+                Return Bild("MidiDetails")
             End Get
         End Property
 
-        Friend ReadOnly Property _1978() As System.Drawing.Bitmap
+        Friend ReadOnly Property Aufnahme() As System.Drawing.Bitmap
             Get
-                Return Bild("_1978")
+                Return Bild("Aufnahme")
             End Get
         End Property
 
-        Friend ReadOnly Property _1977() As System.Drawing.Bitmap
+        Friend ReadOnly Property Abspielen() As System.Drawing.Bitmap
             Get
-                Return Bild("_1977")
+                Return Bild("Abspielen")
             End Get
         End Property
 
-        Friend ReadOnly Property _502() As System.Drawing.Bitmap
+        Friend ReadOnly Property Schnellstarter() As System.Drawing.Bitmap
             Get
-                Return Bild("_502")
+                Return Bild("Schnellstarter")
             End Get
         End Property
 
-        Friend ReadOnly Property _1981() As System.Drawing.Bitmap
+        Friend ReadOnly Property Stopp() As System.Drawing.Bitmap
             Get
-                Return Bild("_1981")
+                Return Bild("Stopp")
             End Get
         End Property
 
-        Friend ReadOnly Property _1979() As System.Drawing.Bitmap
+        Friend ReadOnly Property Pause() As System.Drawing.Bitmap
             Get
-                Return Bild("_1979")
+                Return Bild("Pause")
             End Get
         End Property
 
-        Friend ReadOnly Property E___I428() As System.Drawing.Bitmap
+        Friend ReadOnly Property Zurueck() As System.Drawing.Bitmap
             Get
-                Return Bild("E___I428")
+                Return Bild("Zurueck")
             End Get
         End Property
 
-        Friend ReadOnly Property E___I431() As System.Drawing.Bitmap
+        Friend ReadOnly Property Vorwaerts() As System.Drawing.Bitmap
             Get
-                Return Bild("E___I431")
+                Return Bild("Vorwaerts")
             End Get
         End Property
 
-        Friend ReadOnly Property _891() As System.Drawing.Bitmap
+        Friend ReadOnly Property Online() As System.Drawing.Bitmap
             Get
-                Return Bild("_891")
+                Return Bild("Online")
             End Get
         End Property
 

@@ -207,7 +207,7 @@ Partial Public Class FrmBrowser
 #End Region
 
 #Region "Werkzeuge"
-    Private Sub cmdDownload_Click(sender As System.Object, e As System.EventArgs) Handles cmdInstallDownload.Click
+    Private Sub cmdInstallDownload_Click(sender As System.Object, e As System.EventArgs) Handles cmdInstallDownload.Click
         DownloadSoftware(True)
     End Sub
     Private Sub cmdUpdate_Click(sender As System.Object, e As System.EventArgs) Handles cmdUpdate.Click

@@ -5,15 +5,15 @@ Imports System.Drawing
 Partial Public Class FrmBrowser
     Inherits System.Windows.Forms.Form
 
-    Private a As Boolean
+    Private bInitialisiert As Boolean
 
     ''' <summary>
     ''' Runs its body only once. The flag is set before any loading, so a repeated call during or
     ''' after the loading returns at once.
     ''' </summary>
     Private Sub FirstInitAfterPaint()
-        If a = False Then
-            a = True
+        If bInitialisiert = False Then
+            bInitialisiert = True
 
             'Gleich mal die Programme einlesen, SWC-Datei füllen, etc.
             CApps.s_AktAppOrdnerDefault = ""
@@ -43,9 +43,9 @@ Partial Public Class FrmBrowser
         ' One character per key within an octave, with dashes at the black-key positions. Mid$ is
         ' 1-based, so key 14 gives 14 Mod 12 = 2, position 3, "d".
         Dim cNoten As String = "c-d-ef-g-a-h"
-        Dim cLeft As String = Mid$(cNoten, (iTaste Mod 12) + 1, 1)
+        Dim sNote As String = Mid$(cNoten, (iTaste Mod 12) + 1, 1)
         ' y = 75 lies below the 65-pixel black keys, inside the 101-pixel white key.
-        Grafik.DrawString(cLeft, Me.Font, Brushes.Chocolate, 8, 75)
+        Grafik.DrawString(sNote, Me.Font, Brushes.Chocolate, 8, 75)
         Grafik.Dispose()
 
     End Sub

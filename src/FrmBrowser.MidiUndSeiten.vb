@@ -130,7 +130,7 @@ Partial Public Class FrmBrowser
 #Region "Inits und Events"
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        'FirstInitAfterPaint wird bei cmdHome_Paint aufgerufen
+        'FirstInitAfterPaint wird bei tscbtnInfo_Paint aufgerufen
         ' Midi-In kommt auf dem Thread von winmm an und wird an den Thread des Fensters gereicht:
         del_MidiIn = Sub(bytes, source) BeginInvoke(New MidiIn_Delegate(AddressOf MusicRecived), bytes, source)
         ListInDevs(tscboMidiInDevs)
@@ -236,7 +236,7 @@ Partial Public Class FrmBrowser
         CheckMidiStatus()
     End Sub
 
-    Private Sub cmdHome_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles tscbtnInfo.Paint
+    Private Sub tscbtnInfo_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles tscbtnInfo.Paint
         ' Paint fires on every repaint of tscbtnInfo, so this call is not limited to the first
         ' one.
         FirstInitAfterPaint()

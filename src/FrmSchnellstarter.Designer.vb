@@ -28,8 +28,8 @@ Partial Class FrmSchnellstarter
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.cmnFile = New System.Windows.Forms.ToolStripMenuItem()
         Me.starterTaste = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.starterAdresse = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.starterBeschreibung = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.starterAdresse = New System.Windows.Forms.DataGridViewTextBoxColumn()
         CType(Me.grdStarter, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.cmnsStarter.SuspendLayout()
         Me.SuspendLayout()
@@ -39,7 +39,7 @@ Partial Class FrmSchnellstarter
         Me.grdStarter.AllowUserToAddRows = False
         Me.grdStarter.AllowUserToDeleteRows = False
         Me.grdStarter.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.grdStarter.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.starterTaste, Me.starterAdresse, Me.starterBeschreibung})
+        Me.grdStarter.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.starterTaste, Me.starterBeschreibung, Me.starterAdresse})
         Me.grdStarter.ContextMenuStrip = Me.cmnsStarter
         Me.grdStarter.Dock = System.Windows.Forms.DockStyle.Fill
         Me.grdStarter.Location = New System.Drawing.Point(0, 0)
@@ -91,21 +91,21 @@ Partial Class FrmSchnellstarter
         Me.starterTaste.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
         Me.starterTaste.Width = 40
         '
-        'starterAdresse
-        '
-        Me.starterAdresse.FillWeight = 400.0!
-        Me.starterAdresse.Frozen = True
-        Me.starterAdresse.HeaderText = "Optionale Beschreibung der Aufruf-Adresse"
-        Me.starterAdresse.Name = "starterAdresse"
-        Me.starterAdresse.Width = 400
-        '
         'starterBeschreibung
         '
         Me.starterBeschreibung.FillWeight = 400.0!
         Me.starterBeschreibung.Frozen = True
-        Me.starterBeschreibung.HeaderText = "Aufruf-Adresse (Pfad, URL, MTF usw.)"
+        Me.starterBeschreibung.HeaderText = "Optionale Beschreibung der Aufruf-Adresse"
         Me.starterBeschreibung.Name = "starterBeschreibung"
         Me.starterBeschreibung.Width = 400
+        '
+        'starterAdresse
+        '
+        Me.starterAdresse.FillWeight = 400.0!
+        Me.starterAdresse.Frozen = True
+        Me.starterAdresse.HeaderText = "Aufruf-Adresse (Pfad, URL, MTF usw.)"
+        Me.starterAdresse.Name = "starterAdresse"
+        Me.starterAdresse.Width = 400
         '
         'FrmSchnellstarter
         '
@@ -130,6 +130,6 @@ Partial Class FrmSchnellstarter
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents starterTaste As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents starterAdresse As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents starterBeschreibung As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents starterAdresse As System.Windows.Forms.DataGridViewTextBoxColumn
 End Class

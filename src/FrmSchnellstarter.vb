@@ -18,10 +18,10 @@ Public Class FrmSchnellstarter
 
         T = File.ReadAllText(Datei)
         ' Entries are separated by CRLF and fields by tab, matching what SaveGrid writes.
-        Dim Zwischenspeicher() As String = Split(T, vbNewLine), Zeile() As String, i As Int16
+        Dim Eintraege() As String = Split(T, vbNewLine), Zeile() As String, i As Int16
         grdStarter.Rows.Clear()
-        For i = 0 To UBound(Zwischenspeicher)
-            Zeile = Split(Zwischenspeicher(i), vbTab)
+        For i = 0 To UBound(Eintraege)
+            Zeile = Split(Eintraege(i), vbTab)
             ' Only lines with exactly three fields and a non-empty key become rows; other lines
             ' are dropped.
             If UBound(Zeile) = 2 And Zeile(0) <> "" Then
@@ -53,7 +53,7 @@ Public Class FrmSchnellstarter
     Private Sub cmnsStarter_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles cmnsStarter.ItemClicked
         ' Ohne Zeilen gibt es keine aktuelle Zelle, in die etwas eingefügt werden könnte
         If grdStarter.CurrentCell Is Nothing Then Exit Sub
-        Dim Z As Integer = grdStarter.CurrentCell.RowIndex, MenuName As String, Laufwerk As String = ""
+        Dim Z As Integer = grdStarter.CurrentCell.RowIndex, MenuName As String, Adresse As String = ""
 
         MenuName = e.ClickedItem.Name
         ' The menu is hidden before a folder or file dialog opens.
@@ -62,18 +62,18 @@ Public Class FrmSchnellstarter
         Select Case MenuName
 
             Case "cmnClipboard"
-                Laufwerk = Clipboard.GetText
+                Adresse = Clipboard.GetText
 
             Case "cmnFolder"
-                Laufwerk = GetFolder()
+                Adresse = GetFolder()
 
             Case "cmnFile"
-                Laufwerk = GetFile()
+                Adresse = GetFile()
 
         End Select
 
         ' A cancelled dialog or empty clipboard leaves the address in column 2 unchanged.
-        If Laufwerk <> "" Then grdStarter.Item(2, Z).Value = Laufwerk
+        If Adresse <> "" Then grdStarter.Item(2, Z).Value = Adresse
     End Sub
 
     Private Function GetFolder() As String

@@ -132,7 +132,7 @@ Public Class FrmMidiFileDetails
 
     Private Sub Einstimmen(ByVal iStimmung As Integer)
         Dim iByte As Integer
-        Dim iText As Short
+        Dim iKanal As Short
 
         ' Pitch bend is a 14-bit value with its centre at 8192, so the slider range of -500..500
         ' gives 7692..8692. For example, -500 + 8192 = 7692.
@@ -140,9 +140,9 @@ Public Class FrmMidiFileDetails
         iStimmung = iStimmung + iByte
 
         ' Tuning is sent to all 16 MIDI channels (0-15), not only the channels listed in the grid.
-        For iText = 0 To 15
-            CMidi.PitchBend(iText, iStimmung)
-        Next iText
+        For iKanal = 0 To 15
+            CMidi.PitchBend(iKanal, iStimmung)
+        Next iKanal
 
     End Sub
 

@@ -827,43 +827,43 @@ End_Function:
     End Function
     Private Function GetMetaEvent(ByVal EventByte As Short) As String
         'Liefert von MetaEvent
-        Dim meteo As String = ""
+        Dim sMetaEvent As String = ""
         Select Case EventByte
 
             Case 0
-                meteo = "Sequence Number"
+                sMetaEvent = "Sequence Number"
             Case 1
-                meteo = "Text"
+                sMetaEvent = "Text"
             Case 2
-                meteo = "Copyright"
+                sMetaEvent = "Copyright"
             Case 3
-                meteo = "Track Name"
+                sMetaEvent = "Track Name"
             Case 4
-                meteo = "Instrument Name"
+                sMetaEvent = "Instrument Name"
             Case 5
-                meteo = "Silbe"
+                sMetaEvent = "Silbe"
             Case 6
-                meteo = "Marker"
+                sMetaEvent = "Marker"
             Case 7
-                meteo = "Cue Point"
+                sMetaEvent = "Cue Point"
             Case 8
-                meteo = "Program Name"
+                sMetaEvent = "Program Name"
             Case 9
-                meteo = "Device"
+                sMetaEvent = "Device"
             Case 47S
-                meteo = "End of Track"
+                sMetaEvent = "End of Track"
             Case 81S
-                meteo = "Tempo"
+                sMetaEvent = "Tempo"
             Case 84S
-                meteo = "SMPTE Offset"
+                sMetaEvent = "SMPTE Offset"
             Case 88S
-                meteo = "Taktart"
+                sMetaEvent = "Taktart"
             Case 89S
-                meteo = "Tonart"
+                sMetaEvent = "Tonart"
             Case 127S
-                meteo = "Proproetary Event"
+                sMetaEvent = "Proproetary Event"
         End Select
-        Return meteo
+        Return sMetaEvent
 
     End Function
     Private Function GetMMCComand(ByVal Byte5 As Short) As String

@@ -490,16 +490,13 @@ Public Class CMidi
             Case MidiInMsg.MIM_LONGDATA      'BytePart in eigenes Fenster!
                 'An dieser Stelle liegt eine Datencluster Vor!
                 ' siehe: http://www.codeproject.com/audio/markheath_midi_one.asp
-                Dim ReturnHdr As Object
                 Dim HdrPoint As IntPtr
                 Dim KanalNr As Integer
 
                 ' dwParam1 holds the address of the header the driver returns. The copy gives
                 ' access to dwUser, which holds the slot number set in AddBuffer.
                 HdrPoint = dwParam1
-                ReturnHdr = Marshal.PtrToStructure(HdrPoint, Hdr.GetType)
-
-                Hdr = ReturnHdr
+                Hdr = Marshal.PtrToStructure(HdrPoint, Hdr.GetType)
 
                 If tSysex.SysexInAktiv Then
                     'Wieder neu Hinzufügen!
@@ -717,13 +714,10 @@ Public Class CMidi
     End Sub
 
     Public Shared Sub PitchBend(ByVal ch As Short, ByVal value As Integer)
-        Dim LSB, MSB As Integer
         Dim iLSB, iMSB As Short
         Nibblize(value, iMSB, iLSB)
-        LSB = iLSB
-        MSB = iMSB
         ' Pitch bend carries the low 7 bits first, then the high 7 bits. 8192 is the centre.
-        MidiOutShort(CShort(&HE0 + ch), CShort(LSB), CShort(MSB))
+        MidiOutShort(CShort(&HE0 + ch), iLSB, iMSB)
     End Sub
 
     Public Shared Sub ControlChange(ByVal ch As Integer, ByVal ccNr As Integer, ByVal Value As Integer)
@@ -793,17 +787,14 @@ Public Class CMidi
     Public Shared Sub MidiOutLong(ByVal MidiBytes() As Byte)
 
         'AB HIER!
-        Dim Tempus As Byte()
-        Tempus = MidiBytes
         ' The array stays pinned while the driver uses it, because lpData holds its raw address.
-        Dim pinnedArray As GCHandle = GCHandle.Alloc(Tempus, GCHandleType.Pinned)
+        Dim pinnedArray As GCHandle = GCHandle.Alloc(MidiBytes, GCHandleType.Pinned)
 
         Dim MidiHeader As MIDIHDR
         MidiHeader.lpData = pinnedArray.AddrOfPinnedObject().ToInt32()
-        MidiHeader.dwBufferLength = Tempus.Length
+        MidiHeader.dwBufferLength = MidiBytes.Length
         MidiHeader.dwFlags = 0
 
-        Dim Size As Short = CShort(Marshal.SizeOf(MidiHeader))
         Dim hResult As Integer = midiOutPrepareHeader(MidiOutHandle, MidiHeader, Len(MidiHeader))
 
         If hResult <> 0 Then

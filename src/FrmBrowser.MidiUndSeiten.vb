@@ -209,16 +209,14 @@ Partial Public Class FrmBrowser
         If Me.tsbtnMidiOutAktiv.Checked Then
             midiOutClose()
         Else
-            Dim x As Short = Me.tscboMidiOutDevs.SelectedIndex
-            MIDIOutOpen(x)
+            MIDIOutOpen(Me.tscboMidiOutDevs.SelectedIndex)
         End If
         CheckMidiStatus()
     End Sub
 
     Private Sub tscboMidiOutDevs_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tscboMidiOutDevs.DropDownClosed
-        Dim x As Short = Me.tscboMidiOutDevs.SelectedIndex
         ' Reopens output every time the list closes, even when the selection did not change.
-        MIDIOutOpen(x)
+        MIDIOutOpen(Me.tscboMidiOutDevs.SelectedIndex)
         CheckMidiStatus()
     End Sub
 

@@ -131,13 +131,11 @@ Public Class FrmMidiFileDetails
     End Sub
 
     Private Sub Einstimmen(ByVal iStimmung As Integer)
-        Dim iByte As Integer
         Dim iKanal As Short
 
         ' Pitch bend is a 14-bit value with its centre at 8192, so the slider range of -500..500
         ' gives 7692..8692. For example, -500 + 8192 = 7692.
-        iByte = 8192    '16383/2
-        iStimmung = iStimmung + iByte
+        iStimmung = iStimmung + 8192    '16383/2
 
         ' Tuning is sent to all 16 MIDI channels (0-15), not only the channels listed in the grid.
         For iKanal = 0 To 15

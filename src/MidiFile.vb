@@ -249,7 +249,6 @@ Public Class MidiFile
             ' Die Elemente stehen nun im Ziel; sonst würden sie beim Speichern doppelt geschrieben
             tMidi.Track(iTrackVon).Clear()
         Catch ex As Exception
-            Dim ss As String = ex.Message
 
 
         End Try
@@ -513,13 +512,13 @@ End_Function:
         Do
 
             If VarLen(i) < 128 Then
-                globBytes = CShort(i + 1S)
+                globBytes = i + 1S
                 Exit Do
             End If
             i += 1S
         Loop While i <= 3
 
-        For i = CShort(globBytes - 1S) To 0 Step -1S
+        For i = globBytes - 1S To 0 Step -1S
             If (i < globBytes - 1S) Then
                 Zahl += CInt(VarLen(i) - 128S) * globBasis
             Else
@@ -717,19 +716,19 @@ End_Function:
         With StatusByte
             Select Case StatusByte
                 Case 128S To 143S 'Note off
-                    iKanal += CShort(StatusByte - 128S)
+                    iKanal += StatusByte - 128S
                 Case 144S To 159S         'Note on
-                    iKanal += CShort(StatusByte - 144S)
+                    iKanal += StatusByte - 144S
                 Case 160S To 175S
-                    iKanal += CShort(StatusByte - 160S)
+                    iKanal += StatusByte - 160S
                 Case 176S To 191S
-                    iKanal += CShort(StatusByte - 176S)
+                    iKanal += StatusByte - 176S
                 Case 192S To 207S
-                    iKanal += CShort(StatusByte - 192S)
+                    iKanal += StatusByte - 192S
                 Case 208S To 223S
-                    iKanal += CShort(StatusByte - 208S)
+                    iKanal += StatusByte - 208S
                 Case 224S To 239S
-                    iKanal += CShort(StatusByte - 224S)
+                    iKanal += StatusByte - 224S
                 Case Else
                     iKanal = -1S
             End Select
@@ -749,31 +748,31 @@ End_Function:
 
             Select Case StatusByte
                 Case 128S To 143S 'Note off
-                    iKanal = CShort(StatusByte - 128S)
+                    iKanal = StatusByte - 128S
                     sTemp = "Note off"
 
                 Case 144S To 159S
-                    iKanal = CShort(StatusByte - 144S)
+                    iKanal = StatusByte - 144S
                     sTemp = "Note on"
 
                 Case 160S To 175S
-                    iKanal = CShort(StatusByte - 160S)
+                    iKanal = StatusByte - 160S
                     sTemp = "Polyphon Pressure"
 
                 Case 176S To 191S
-                    iKanal = CShort(StatusByte - 176S)
+                    iKanal = StatusByte - 176S
                     sTemp = "Control Change"
 
                 Case 192S To 207S
-                    iKanal = CShort(StatusByte - 192S)
+                    iKanal = StatusByte - 192S
                     sTemp = "Instrument"
 
                 Case 208S To 223S
-                    iKanal = CShort(StatusByte - 208S)
+                    iKanal = StatusByte - 208S
                     sTemp = "Channel Pressure"
 
                 Case 224S To 239S
-                    iKanal = CShort(StatusByte - 224S)
+                    iKanal = StatusByte - 224S
                     sTemp = "Pitch Bend"
 
                 Case 240S
@@ -1059,13 +1058,13 @@ End_Function:
         Do
             If i_RohBytePos + iPos >= b_RohData.Length Then Exit Do
             If b_RohData(i_RohBytePos + iPos) < &H80 Then
-                iBytes = CShort(iPos + 1S)
+                iBytes = iPos + 1S
                 Exit Do
             End If
             iPos += 1S
         Loop While iPos <= 3S
 
-        For iPos = CShort(iBytes - 1S) To 0 Step -1S
+        For iPos = iBytes - 1S To 0 Step -1S
             Dim d As Short
             d = b_RohData(i_RohBytePos + iPos)
             If iPos < iBytes - 1S Then d -= 128S
@@ -1092,8 +1091,8 @@ End_Function:
         If b_RohData Is Nothing OrElse b_RohData.Length < 14 Then Return -1
 
         'Header checken
-        sTemp = CStr(Chr(b_RohData(0))) & CStr(Chr(b_RohData(1))) & _
-                CStr(Chr(b_RohData(2))) & CStr(Chr(b_RohData(3)))
+        sTemp = Chr(b_RohData(0)) & Chr(b_RohData(1)) & _
+                Chr(b_RohData(2)) & Chr(b_RohData(3))
 
         If sTemp.ToLower <> "mthd" Then Return -1
 
@@ -1161,12 +1160,12 @@ End_Function:
                             ' 01 08    000CC0 30
 
                             If UBound(Daten) >= 5 Then
-                                GetTaktArt(CShort(Daten(2)), CShort(Daten(3)), _
-                                              CShort(Daten(4)), CShort(Daten(5)))
+                                GetTaktArt(Daten(2), Daten(3), _
+                                              Daten(4), Daten(5))
                             End If
 
                         Case &H59  'Tonart
-                            If UBound(Daten) >= 3 Then GetTonArt(CShort(Daten(2)), CShort(Daten(3)))
+                            If UBound(Daten) >= 3 Then GetTonArt(Daten(2), Daten(3))
 
                         Case &H1S   'Texte
                             AddText(tMidi.Text, GetText(Daten, 2S))
@@ -1223,8 +1222,8 @@ End_Function:
             ' lBytePos does not advance here, so every later slot is skipped the same way.
             If b_RohData(lBytePos + 4S) > 127 Then Continue For
 
-            sTemp = CStr(Chr(b_RohData(lBytePos))) & CStr(Chr(b_RohData(lBytePos + 1S))) & _
-                    CStr(Chr(b_RohData(lBytePos + 2S))) & CStr(Chr(b_RohData(lBytePos + 3S)))
+            sTemp = Chr(b_RohData(lBytePos)) & Chr(b_RohData(lBytePos + 1S)) & _
+                    Chr(b_RohData(lBytePos + 2S)) & Chr(b_RohData(lBytePos + 3S))
             iLen = BytesToInt32(b_RohData(lBytePos + 4S), b_RohData(lBytePos + 5S), _
                            b_RohData(lBytePos + 6S), b_RohData(lBytePos + 7S))
             ' A length past the end of the data is cut to what remains.
@@ -1599,10 +1598,10 @@ End_Function:
 
                     Case &H80 To &H8F
                         ' Note off reports velocity 0, the same as a note on with velocity 0.
-                        RaiseEvent Ton_Out(CShort(ele.Data(1)), 0S, ele.Kanal)
+                        RaiseEvent Ton_Out(ele.Data(1), 0S, ele.Kanal)
 
                     Case &H90 To &H9F
-                        RaiseEvent Ton_Out(CShort(ele.Data(1)), CShort(ele.Data(2)), ele.Kanal)
+                        RaiseEvent Ton_Out(ele.Data(1), ele.Data(2), ele.Kanal)
 
                     Case &HFF
                         ' Ein Tempowechsel gilt für die folgenden Pausen
@@ -1630,10 +1629,9 @@ End_Function:
         Dim tTimer As Decimal
         Static First As Decimal
         Static Frequency As Decimal
-        Dim iErgebnis As Integer
 
-        If Frequency = 0 Then iErgebnis = CInt(QueryPerformanceFrequency(Frequency))
-        iErgebnis = CInt(QueryPerformanceCounter(tTimer))
+        If Frequency = 0 Then QueryPerformanceFrequency(Frequency)
+        QueryPerformanceCounter(tTimer)
 
         ' A First of 0 means no start point yet, so the first call starts timing.
         If First = 0 Or reset Then

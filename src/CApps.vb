@@ -32,7 +32,7 @@ Public Class CApps
 
     Public Shared Function FillApps() As Boolean
         diApp = New Dictionary(Of String, AppType)
-        s_SWC(1) = ""
+        s_SWC(SWC.MAIN) = ""
         Dim sFile As String = CCB.GetLocalHtmlFolder() + "\_CBR\Software.txt"
         Try
             Dim sLines() As String

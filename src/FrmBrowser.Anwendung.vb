@@ -52,7 +52,7 @@ Partial Public Class FrmBrowser
             "Update möglich", "Demoversion", "Vollversion"}
         Dim app As CApps.AppType = CApps.GetAppBySWC(sAppOrdner)
         CReg.i_SoftwareID = app.iID
-        CReg.s_SWC(1) = app.SWC
+        CReg.s_SWC(SWC.MAIN) = app.SWC
         CApps.s_AktMainSWC = app.SWC2
         CApps.s_AktAppOrdnerDefault = app.Ordner
         CReg.s_Softwarename = app.Name
@@ -96,7 +96,7 @@ Partial Public Class FrmBrowser
             If CReg.s_Softwarename = "" Then Throw New Exception("Keine Software ausgewählt")
 
             Dim sUrl, sLocal, sModus As String
-            Dim app As CApps.AppType = CApps.GetAppBySWC(CReg.s_SWC(1))
+            Dim app As CApps.AppType = CApps.GetAppBySWC(CReg.s_SWC(SWC.MAIN))
             sUrl = CReg.s_UpdateUrl   'Update vor Setup
             sModus = "Software-Update"
             If install Then

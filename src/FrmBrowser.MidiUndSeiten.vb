@@ -260,16 +260,16 @@ Partial Public Class FrmBrowser
     Public Sub SetModus(ByVal modus As Short, Optional ByVal MitCheck As Boolean = False)
         'unterschiedliches Update der Buttons und der Anzeige der Modi:
         Select Case modus
-            Case 0 : lblInfo.Text = "Musik Stop (F4 zum abspielen)"
+            Case GO.MODUS_STOP : lblInfo.Text = "Musik Stop (F4 zum abspielen)"
                 tsbtnStatus.Image = tsBtnPause.Image
                 cMF.MusicStop()
                 AllSoundsOff()
                 KlavierNeu(False)
-            Case 1 : lblInfo.Text = "Musik Play... (F4 zum stoppen)"
+            Case GO.MODUS_TUTOR : lblInfo.Text = "Musik Play... (F4 zum stoppen)"
                 tsbtnStatus.Image = tsptnPlay.Image
                 tmrDemo.Enabled = True
                 cMF.MusicPlay(0)
-                SetModus(0)
+                SetModus(GO.MODUS_STOP)
             Case 2 : lblInfo.Text = "Musik Aufnahme... (F3 zum stoppen)"
                 tsbtnStatus.Image = tsBtnRecord.Image
                 ' Recording starts on a new, empty MidiFile2, which replaces the music in memory.
@@ -346,16 +346,16 @@ Partial Public Class FrmBrowser
     End Sub
 
     Private Sub PlayMidiUrl(ByVal sUrl As String)
-        Me.SetModus(0)
+        Me.SetModus(GO.MODUS_STOP)
         'Zuerst Temp rätumen:
         Dim sPath = GetLocalHtmlFolder() & "\temp.mid"
         ' Deleting first means an older temp.mid can't be loaded if the download does not write
         ' the file.
         If File.Exists(sPath) Then File.Delete(sPath)
         Me.DateiDownload(sUrl, sPath, "Download MIDI-File")
-        Me.SetModus(0)
+        Me.SetModus(GO.MODUS_STOP)
         Me.SetNewMidiFileInstance(sPath)
-        Me.SetModus(1)
+        Me.SetModus(GO.MODUS_TUTOR)
     End Sub
 
     Private Sub DateiLaden()
@@ -363,9 +363,9 @@ Partial Public Class FrmBrowser
         With dia
             .Filter = "Midi-Datei (*.Mid)|*.Mid"
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
-                Me.SetModus(0)
+                Me.SetModus(GO.MODUS_STOP)
                 Me.SetNewMidiFileInstance(.FileName)
-                Me.SetModus(1)
+                Me.SetModus(GO.MODUS_TUTOR)
             End If
         End With
     End Sub
@@ -587,13 +587,13 @@ Partial Public Class FrmBrowser
         If e.Control Then
             Dim i As Short = -1, Key As Short
             Key = e.KeyCode ' KeyValue enthält unter Mono auch die Umschalttasten
-            ' Ctrl with top-row keys (codes 48-57) or numpad keys (96-105). 0 goes home; n opens
+            ' Ctrl with top-row keys (D0-D9) or numpad keys (NumPad0-NumPad9). 0 goes home; n opens
             ' the nth favourite, so Ctrl+3 selects item index 2, and only when at least 3 items
             ' exist. Other keys leave i at -1.
-            If Key >= 48 And Key <= 57 Then 'zahlenreihe
-                i = Key - 48
-            ElseIf Key >= 96 And Key <= 105 Then ' numpad
-                i = Key - 96
+            If Key >= Keys.D0 And Key <= Keys.D9 Then 'zahlenreihe
+                i = Key - Keys.D0
+            ElseIf Key >= Keys.NumPad0 And Key <= Keys.NumPad9 Then ' numpad
+                i = Key - Keys.NumPad0
             End If
             If i = 0 Then
                 BrowseHome()

@@ -37,7 +37,7 @@ Public Class FrmSchnellstarter
             For i = 0 To .Rows.Count - 1
                 ' Rows with an empty key are not written, so they are gone after the next load.
                 If .Item(0, i).Value <> "" Then
-                    s.Append(.Item(0, i).Value & Chr(9) & .Item(1, i).Value & Chr(9) & .Item(2, i).Value & vbNewLine)
+                    s.Append(.Item(0, i).Value & vbTab & .Item(1, i).Value & vbTab & .Item(2, i).Value & vbNewLine)
                 End If
             Next
 

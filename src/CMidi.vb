@@ -361,7 +361,7 @@ Public Class CMidi
     '''<summary>Ist MidiIn geöffnet?</summary>
     Public Shared ReadOnly Property MidiInAktiv() As Boolean
         Get
-            Return Not CBool(MidiInHandle = 0)
+            Return MidiInHandle <> 0
         End Get
     End Property
 
@@ -527,7 +527,7 @@ Public Class CMidi
     '''<summary>Ist MidiOut geöffnet?</summary>
     Public Shared ReadOnly Property MidiOutAktiv() As Boolean
         Get
-            Return Not CBool(MidiOutHandle = 0)
+            Return MidiOutHandle <> 0
         End Get
     End Property
 
@@ -881,10 +881,10 @@ Public Class CMidi
         If InHandle = 0 Then Exit Sub
 
         Dim tHdrSize As Short = 64
-        Dim i As IntPtr = gchData.AddrOfPinnedObject()
+        Dim DatenPoint As IntPtr = gchData.AddrOfPinnedObject()
         ' Each slot starts 64 bytes after the one before. For iNr 2 the buffer starts at the array
         ' address plus 128.
-        Dim ho As Integer = i.ToInt32 + tHdrSize * iNr
+        Dim iAdresse As Integer = DatenPoint.ToInt32 + tHdrSize * iNr
 
         With tMidiHdr(iNr)
             ' Address, length and slot number are set only on the first call. A buffer queued
@@ -892,7 +892,7 @@ Public Class CMidi
             If Erstmals Then
                 .dwBufferLength = tHdrSize
                 .dwUser = iNr            'Eindeutig machen!
-                .lpData = ho
+                .lpData = iAdresse
             End If
 
             .dwBytesRecorded = 0
@@ -901,15 +901,15 @@ Public Class CMidi
         End With
 
         Dim tLen As Integer = Marshal.SizeOf(tMidiHdr(iNr))
-        Dim s As Integer = midiInPrepareHeader(InHandle, tMidiHdr(iNr), tLen)
-        If s <> 0 Then
-            ShowMidiInErr(CShort(s), "midiInPrepareHeader")
+        Dim iResult As Integer = midiInPrepareHeader(InHandle, tMidiHdr(iNr), tLen)
+        If iResult <> 0 Then
+            ShowMidiInErr(CShort(iResult), "midiInPrepareHeader")
             Exit Sub
         End If
 
-        s = midiInAddBuffer(InHandle, tMidiHdr(iNr), tLen)
-        If s <> 0 Then
-            ShowMidiInErr(CShort(s), "midiInAddBuffer")
+        iResult = midiInAddBuffer(InHandle, tMidiHdr(iNr), tLen)
+        If iResult <> 0 Then
+            ShowMidiInErr(CShort(iResult), "midiInAddBuffer")
             Exit Sub
         End If
     End Sub

@@ -974,7 +974,6 @@ End_Function:
         '8-15 Moll
 
         Dim iTone As Short
-        Dim sTone As String = ""
         '247=-9 4=+4 254=-2
 
         iTone = sf

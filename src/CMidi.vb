@@ -544,8 +544,8 @@ Public Class CMidi
         c.Items.Clear()
 
         ' Device -1 is the MIDI mapper. It is listed first, so every real device sits one index
-        ' higher in the list. 52 is the packed size: 2+2+4+32+2+2+2+2+4.
-        If midiOutGetDevCaps(-1, m, 52) = 0 Then
+        ' higher in the list. ms is the packed size, 52: 2+2+4+32+2+2+2+2+4.
+        If midiOutGetDevCaps(-1, m, ms) = 0 Then
             c.Items.Add(m.szPname)
             MidiMapper = True
         End If
